@@ -1,0 +1,404 @@
+Imports Microsoft
+Imports System.IO
+Imports System.IO.FileStream
+Imports System.IO.BinaryReader
+Imports System.IO.BinaryWriter
+Imports System.Text
+Imports System.Math
+Imports System.String
+Imports System.Byte
+Imports System.Security.Cryptography
+Imports System.Windows.Forms.Application
+Imports System.Windows.Forms.MessageBox
+Imports System.Runtime.InteropServices
+
+Public Class ExportCity
+
+    <DllImport("zlib1.DLL", EntryPoint:="compress", SetLastError:=False)> _
+    Friend Shared Function CompressByteArray(ByVal dest As Byte(), ByRef destLen As Int32, _
+    ByVal src As Byte(), _
+    ByVal srcLen As Int32) As Int32
+    End Function
+
+    Public Shared Function RC4EnDeCrypt(ByVal plaintxt As Byte(), _
+    ByVal password As Byte()) As Byte()
+        Dim a As Integer
+        Dim cipher(plaintxt.Length) As Byte
+        Dim i As Integer
+        Dim j As Integer
+        Dim k As Integer
+        Dim temp As Integer
+        Dim sbox(256) As Integer
+        i = 0
+        j = 0
+        ' Initialize substitution table.
+        RC4Initialize(password, sbox)
+        ' Loop through the byte array, enciphering/deciphering each byte.
+        For a = 0 To plaintxt.Length - 1
+            i = (i + 1) Mod 256
+            j = (j + sbox(i)) Mod 256
+            ' Rearrange the values in the substitution table.
+            temp = sbox(i)
+            sbox(i) = sbox(j)
+            sbox(j) = temp
+            ' Determine which substitution table element to use.
+            k = sbox((sbox(i) + sbox(j)) Mod 256)
+            ' Encipher/decipher the byte and add it to the encrypted value array.
+            plaintxt(a) = plaintxt(a) Xor Convert.ToByte(k)
+        Next
+        Return plaintxt
+    End Function
+    Protected Shared Sub RC4Initialize(ByVal key As Byte(), _
+    ByRef sbox() As Integer)
+        Dim a, j, temp As Integer
+        Dim keylength As Integer = key.Length
+        For a = 0 To 255
+            sbox(a) = a
+        Next
+        j = 0
+        For a = 0 To 255
+            j = (j + sbox(a) + key(a Mod keylength)) Mod 256
+            'Swap byte
+            temp = sbox(a)
+            sbox(a) = sbox(j)
+            sbox(j) = temp
+        Next
+    End Sub
+
+    Function CompressBytes(ByRef Data() As Byte, _
+                Optional ByRef TempBuffer() As Byte = Nothing) As Integer
+        Dim BytesNeeded As Long
+
+        Dim BytesNeededLng As Int32
+        Dim Result As Integer
+        Dim HasTempBuffer As Boolean
+
+        BytesNeeded = UBound(Data) + 1
+
+        If TempBuffer Is Nothing Then
+            HasTempBuffer = False
+        Else
+            HasTempBuffer = True
+        End If
+
+
+        'Make temp buffer bigger as ZLIB api sometimes asks for more
+        BytesNeededLng = UBound(Data) + 1
+        BytesNeededLng = CType(BytesNeededLng + (BytesNeededLng * 0.01) + 12, Integer)
+
+        ReDim TempBuffer(BytesNeededLng)
+
+        Result = ExportCity.CompressByteArray(TempBuffer, BytesNeededLng, Data, UBound(Data) + 1)
+
+
+        If Result = 0 Then
+            If HasTempBuffer Then
+
+                ReDim Preserve TempBuffer(0 To BytesNeededLng - 1)
+            Else
+
+                ReDim Data(0 To BytesNeededLng - 1)
+                System.Array.Copy(TempBuffer, Data, BytesNeededLng)
+                TempBuffer = Nothing
+            End If
+            Return BytesNeededLng
+
+
+        Else
+            Return -1
+
+        End If
+
+
+    End Function
+
+
+    Public Shared Function StrToByteArray(ByVal str As String) As Byte()
+        Dim encoding As System.Text.Encoding = System.Text.Encoding.Default
+        Return encoding.GetBytes(str)
+    End Function
+
+    Public Function Pak(ByVal source As String, ByVal target As String, ByVal version As Integer, _
+                        ByVal built As Integer, ByVal ModExport As Boolean) As Byte
+
+        Dim StartFilePos() As Integer
+        Dim FileTotalLen() As Integer
+        Dim streamread As FileStream
+        Dim FileBin() As Byte
+        Dim FileList As ArrayList
+        Dim FilePosBin As Integer
+        Dim FileExportList As ArrayList
+        Dim streamMap As FileStream
+        Dim bwMap, TOCBW, bw As BinaryWriter
+        Dim bwft As BinaryWriter
+        Dim StampBin() As Byte
+        Dim FlightTableBin() As Byte
+        Dim FileName() As Byte
+        Dim POSTOCBIN As Integer
+        Dim streamtoc, streammaps, streamft As FileStream
+        Dim shalist() As String
+        Dim listelen() As Integer
+        Dim pathlen As Integer
+        Dim shaMap, shaMaps As SHA1CryptoServiceProvider
+        Dim currentSourceFileIn As FileStream
+        Dim filestamp, posstamp As Integer
+        Dim tmpList As ArrayList
+        Dim streamread2 As FileStream
+        Dim tempFileName, AppPath As String
+        Dim outPut As StreamWriter
+
+
+        If ModExport = True Then
+            tmpList = New ArrayList
+            For Each item As String In My.Computer.FileSystem.GetFiles(My.Forms.Cityexport.PaksFolder, FileIO.SearchOption.SearchTopLevelOnly, "*.*")
+
+                tempFileName = My.Computer.FileSystem.GetFileInfo(item).Name
+                If Left(tempFileName, 4) <> "all_" Then
+                    If Left(tempFileName, 4) <> "l10n" Then
+                        If Left(tempFileName, 5) <> "land_" Then
+                            If Left(tempFileName, 5) <> "LAND_" Then
+                                If Left(tempFileName, 6) <> "master" Then
+                                    tmpList.Add(tempFileName)
+                                End If
+                            End If
+                        End If
+                    End If
+                End If
+
+            Next item
+
+            AppPath = My.Computer.FileSystem.GetParentPath(target)
+            outPut = IO.File.CreateText(AppPath & "\Liste des mods - Mods list.txt")
+            outPut.WriteLine("Liste des mods - Mods list")
+            outPut.WriteLine("--------------------------")
+            outPut.WriteLine("")
+            outPut.WriteLine("")
+            For Each item As String In tmpList
+
+                outPut.WriteLine(item)
+
+            Next item
+            outPut.WriteLine("")
+            outPut.WriteLine("")
+            outPut.WriteLine("Lisez ceci SVP :")
+            outPut.WriteLine("----------------")
+            outPut.WriteLine("")
+            outPut.WriteLine("Si vous publiez votre ville en ligne, il est utile de publier cette liste car certains mods utilisés dans votre ville seront requis pour l'ouvrir sur une autre machine.")
+            outPut.WriteLine("")
+            outPut.WriteLine("")
+            outPut.WriteLine("Read please :")
+            outPut.WriteLine("-------------")
+            outPut.WriteLine("")
+            outPut.WriteLine("If you want to share your city online don't forget to share this list too because some mods used in your city are required to open it on another computer.")
+            outPut.Close()
+            outPut.Dispose()
+
+        End If
+
+
+
+        FileList = New ArrayList
+        FileExportList = New ArrayList
+        shalist = Nothing
+        listelen = Nothing
+
+        FilePosBin = 1
+
+        FileList.Add(source)
+        FileExportList.Add(FileLen(source))
+
+        ReDim shalist(FileList.Count - 1)
+        ReDim listelen(FileList.Count - 1)
+        ReDim StartFilePos(FileList.Count - 1)
+        ReDim FileTotalLen(FileList.Count - 1)
+
+        shalist(0) = System.IO.Path.PathSeparator
+        pathlen = InStrRev(FileList(0), "\")
+        shalist(0) = Right(FileList(0), Len(FileList(0)) - pathlen)
+        listelen(0) = Len(shalist(0)) + 1
+
+        streamtoc = New FileStream(target, FileMode.Create, FileAccess.Write)
+        TOCBW = New BinaryWriter(streamtoc)
+        TOCBW.Seek(48, SeekOrigin.Begin)
+        POSTOCBIN = CInt(48)
+
+        StartFilePos(0) = CInt(48)
+        filestamp = 0
+
+        streamread = New FileStream(CStr(FileList(0)), FileMode.Open, FileAccess.Read)
+        ReDim FileBin(FileExportList(0) - 1)
+        streamread.Seek(0, SeekOrigin.Begin)
+        streamread.Read(FileBin, 0, CInt(FileExportList(0)))
+
+        ' Compress and write source file
+        '-------------------------------
+
+        Me.CompressBytes(FileBin, Nothing)
+
+
+        FileTotalLen(0) = FileBin.Length
+        With TOCBW
+            .Write(FileBin)
+        End With
+
+        streamread.Close()
+        streamread.Dispose()
+
+
+        '--------------------------------------------------
+        'Flight table
+        '--------------------------------------------------
+        My.Forms.PakUnpak.Status.Text = "RePak "
+        System.Windows.Forms.Application.DoEvents()
+
+        streamft = New FileStream("FT.dat", FileMode.Create, FileAccess.Write)
+        bwft = New BinaryWriter(streamft)
+        bwft.Seek(0, SeekOrigin.Begin)
+
+        Dim value1 As Integer = 0
+        value1 = FileTotalLen(0)        'compressed length - offset 0
+
+        Dim value2 As Integer = 0
+        value2 = FileExportList(0)      'uncompressed length  - offset 4
+
+        Dim value3 As Integer = 0
+        value3 = StartFilePos(0)        'offset into pak file - offset 8
+
+        Dim value4 As Integer = 0
+        value4 = listelen(0)            'filename length - offset 36
+
+        FileName = StrToByteArray(shalist(0))
+
+        Dim value10 As Byte = 0
+        Dim value11 As Byte = 1
+
+        shaMap = New SHA1CryptoServiceProvider()
+        currentSourceFileIn = System.IO.File.Open(FileList(0), FileMode.Open)
+        currentSourceFileIn.Position = 0
+
+        StampBin = shaMap.ComputeHash(currentSourceFileIn)
+
+        currentSourceFileIn.Close()
+        currentSourceFileIn.Dispose()
+
+        With bwft
+
+            .Write(value1)
+            .Write(value2)
+            .Write(value3)
+            .Write(StampBin)
+            .Write(value10)
+            .Write(value11)
+            .Write(value10)
+            .Write(value10)
+            .Write(value4)
+            .Write(FileName)
+
+            .Write(value10)
+
+        End With
+
+        System.Windows.Forms.Application.DoEvents()
+
+        bwft.Close()
+        streamft.Close()
+        streamft.Dispose()
+
+
+        '--------------------------------------------------
+        'Encrypt flight table file section
+        '--------------------------------------------------
+
+        FlightTableBin = My.Computer.FileSystem.ReadAllBytes("FT.dat")
+
+        ' RC4 key of the pak format: put the 16 key bytes here
+        Dim command2(15) As Byte
+        command2(0) = &H0
+        command2(1) = &H0
+        command2(2) = &H0
+        command2(3) = &H0
+        command2(4) = &H0
+        command2(5) = &H0
+        command2(6) = &H0
+        command2(7) = &H0
+        command2(8) = &H0
+        command2(9) = &H0
+        command2(10) = &H0
+        command2(11) = &H0
+        command2(12) = &H0
+        command2(13) = &H0
+        command2(14) = &H0
+        command2(15) = &H0
+
+
+        RC4EnDeCrypt(FlightTableBin, command2)
+
+        posstamp = 0
+
+        TOCBW.Close()
+
+
+        posstamp = CInt(FileLen(target))
+
+        streammaps = New FileStream(target, FileMode.Open, FileAccess.Write)
+        bwMap = New BinaryWriter(streammaps)
+        bwMap.Seek(0, SeekOrigin.End)
+
+        With bwMap
+
+            .Write(FlightTableBin)
+
+        End With
+
+        bwMap.Close()
+
+        shaMaps = New SHA1CryptoServiceProvider()
+        streamread2 = System.IO.File.Open(target, FileMode.Open)
+        streamread2.Position = 48
+        StampBin = shaMaps.ComputeHash(streamread2)
+
+        streamread2.Close()
+        streamread2.Dispose()
+
+        streamMap = New FileStream(target, FileMode.Open, FileAccess.Write)
+        bw = New BinaryWriter(streamMap)
+        bw.Seek(0, SeekOrigin.Begin)
+
+        Dim value As String = "MCPK"
+        FileName = StrToByteArray(value)
+
+        Dim value5 As Integer = 0
+        value5 = version
+
+        Dim value6 As Integer = 0
+        value6 = built
+
+        Dim value7 As Integer = 0
+        value7 = FilePosBin
+
+
+
+
+        With bw
+
+            .Write(FileName)
+            .Write(value5)
+            .Write(value6)
+            .Write(StampBin)
+            .Write(posstamp)
+            .Write(value7)
+
+        End With
+
+        bw.Close()
+        streamtoc.Close()
+        streamtoc.Dispose()
+
+        Kill("FT.dat")
+
+        If My.Forms.PakUnpak.langue = "French" Then MsgBox("Le fichier CXLsav a été créé.", , "Job Terminé")
+        If My.Forms.PakUnpak.langue = "English" Then MsgBox("CXLsav file is created.", , "Job done")
+
+    End Function
+
+End Class
