@@ -1,0 +1,56 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Each test gets an empty work folder and an App.ini beside the program whose language shows no
+''' message box; the forms it opened are disposed afterwards, so the next test gets new ones.
+''' </summary>
+Public MustInherit Class Harness
+    Implements IDisposable
+
+    Protected Shared ReadOnly ProgramDir As String = CitiesXL_PakUnpak.My.MyProject.Application.Info.DirectoryPath
+    Protected Shared ReadOnly IniFile As String = Path.Combine(ProgramDir, "App.ini")
+    Protected ReadOnly Work As String = Path.Combine(Path.GetTempPath(), "pakunpak-" & Guid.NewGuid().ToString("N"))
+
+    Friend ReadOnly Property Forms As CitiesXL_PakUnpak.My.MyProject.MyForms
+        Get
+            Return CitiesXL_PakUnpak.My.MyProject.Forms
+        End Get
+    End Property
+
+    Protected Sub New()
+        Directory.CreateDirectory(Work)
+        WriteIni("[Language]", "Default=Silent")
+    End Sub
+
+    Protected Shared Sub WriteIni(ParamArray lines As String())
+        File.WriteAllLines(IniFile, lines)
+    End Sub
+
+    ''' <summary>Writes a file under the work folder, making its folders.</summary>
+    Protected Function Put(relative As String, content As Byte()) As String
+        Dim full As String = Path.Combine(Work, relative)
+        Directory.CreateDirectory(Path.GetDirectoryName(full))
+        File.WriteAllBytes(full, content)
+        Return full
+    End Function
+
+    Protected Shared Function Bytes(content As String) As Byte()
+        Return System.Text.Encoding.ASCII.GetBytes(content)
+    End Function
+
+    ''' <summary>The main window as the program holds it, loaded from the App.ini in place now.</summary>
+    Protected Function MainWindow() As CitiesXL_PakUnpak.PakUnpak
+        Dim main = Forms.PakUnpak
+        main.Show()
+        Return main
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If TypeOf open Is CitiesXL_PakUnpak.PakUnpak Then DirectCast(open, CitiesXL_PakUnpak.PakUnpak).langue = ""
+            open.Dispose()
+        Next
+        File.Delete(IniFile)
+        Directory.Delete(Work, True)
+    End Sub
+End Class
