@@ -132,8 +132,8 @@ Public Class LVLRePak
         'Nom du fichier dans la table
         Tph(0) = CStr(System.IO.Path.PathSeparator)
         Dim p111 As Integer
-        ' Index of the last backslash, 0 when there is none, so Right keeps only the file name.
-        p111 = InStrRev(CStr(ft.Item(0)), "\", -1, CompareMethod.Binary)
+        ' Index of the last separator, 0 when there is none, so Right keeps only the file name.
+        p111 = InStrRev(CStr(ft.Item(0)), IO.Path.DirectorySeparatorChar, -1, CompareMethod.Binary)
         Tph(0) = Right(CStr(ft.Item(0)), Len(ft.Item(0)) - p111)
         ' Counts the zero byte written after the name; "city.lvl" gives 9.
         Filelength_L(0) = Len(Tph(0)) + 1

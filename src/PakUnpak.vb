@@ -150,7 +150,7 @@ Public Class PakUnpak
         End If
 
         ' This is a plain substring test. Both C:\mod\data and C:\mod\database\x pass.
-        If InStr(sourcedossier, "\data") = 0 Then
+        If InStr(sourcedossier, IO.Path.DirectorySeparatorChar & "data") = 0 Then
             If langue = "French" Then
                 MsgBox("Il n'y a pas de dossier data à compresser !", , "Attention !")
             End If

@@ -147,10 +147,10 @@ Public Class RePak
             Tph(i3) = CStr(System.IO.Path.PathSeparator)
             Dim p111 As Integer
 
-            ' Position of the last "data\", minus one so Right keeps "data\" itself. For
+            ' Position of the last "data" and separator, minus one so Right keeps "data\" itself. For
             ' "C:\mod\data\city\a.xml" it is 8 - 1 = 7, giving "data\city\a.xml". When absent, -1
             ' makes Right keep the whole path.
-            p111 = InStrRev(CStr(ft.Item(i3)), "data\", -1, CompareMethod.Binary) - 1
+            p111 = InStrRev(CStr(ft.Item(i3)), "data" & IO.Path.DirectorySeparatorChar, -1, CompareMethod.Binary) - 1
             Tph(i3) = Right(CStr(ft.Item(i3)), Len(ft.Item(i3)) - p111)
             ' Table names use forward slashes.
             Tph(i3) = Replace(Tph(i3), "\", "/")

@@ -545,7 +545,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
 
             For Filetab = 0 To FTDatSize - 1
                 NameTabs(Filetab) = Path.PathSeparator
-                LastSeparator = InStrRev(FullName(Filetab), "\") - 1
+                LastSeparator = InStrRev(FullName(Filetab), IO.Path.DirectorySeparatorChar) - 1
                 ' Only the file name is stored; folder names are dropped.
                 NameTabs(Filetab) = Right(FullName(Filetab), Len(FullName(Filetab)) - LastSeparator - 1)
                 ' The +1 counts the zero byte written after the name. It matches the byte count

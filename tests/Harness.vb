@@ -38,6 +38,24 @@ Public MustInherit Class Harness
         Return System.Text.Encoding.ASCII.GetBytes(content)
     End Function
 
+    ''' <summary>Reads an archive's header and its decrypted table: the entries' names.</summary>
+    Protected Shared Function TableNames(archive As String, ByRef version As Integer, ByRef built As Integer) As List(Of String)
+        Dim all As Byte() = File.ReadAllBytes(archive)
+        Assert.Equal("MCPK", System.Text.Encoding.ASCII.GetString(all, 0, 4))
+        version = BitConverter.ToInt32(all, 4)
+        built = BitConverter.ToInt32(all, 8)
+        Dim offset As Integer = BitConverter.ToInt32(all, 32)
+        Dim table As Byte() = CitiesXL_PakUnpak.Unpak.RC4EnDeCrypt(all.Skip(offset).ToArray(), New Byte(15) {})
+        Dim names As New List(Of String)
+        Dim at As Integer = 0
+        For entry As Integer = 1 To BitConverter.ToInt32(all, 36)
+            Dim length As Integer = BitConverter.ToInt32(table, at + 36)
+            names.Add(System.Text.Encoding.ASCII.GetString(table, at + 40, length - 1))
+            at += 40 + length
+        Next
+        Return names
+    End Function
+
     ''' <summary>The main window as the program holds it, loaded from the App.ini in place now.</summary>
     Protected Function MainWindow() As CitiesXL_PakUnpak.PakUnpak
         Dim main = Forms.PakUnpak

@@ -1,0 +1,114 @@
+Imports CitiesXL_PakUnpak
+
+Public Class SgbinTests
+    Inherits Harness
+
+    ''' <summary>A DDS texture whose pixel format says DXT1; its last four bytes are zero.</summary>
+    Private Shared ReadOnly Texture As Byte() = Bytes("DDS ").Concat(New Byte(79) {}).Concat(Bytes("DXT1")).Concat(Enumerable.Repeat(CByte(7), 60)).Concat(New Byte(3) {}).ToArray()
+
+    ''' <summary>The texture as an .sgbin holds it: ten bytes before it, two after.</summary>
+    Private Shared Function Wrapped(dds As Byte()) As Byte()
+        Return New Byte() {1, 0, 0, 128, 190, 190}.Concat(BitConverter.GetBytes(dds.Length)).Concat(dds).Concat({CByte(237), CByte(237)}).ToArray()
+    End Function
+
+    ''' <summary>An MCPK archive of the named entries, each compressed by the program's packer.</summary>
+    Private Shared Function Sgbin(ParamArray entries As Object()) As Byte()
+        Dim data As New MemoryStream(), table As New MemoryStream()
+        Dim body As New BinaryWriter(data), index As New BinaryWriter(table)
+        body.Write(New Byte(47) {})
+        For i As Integer = 0 To entries.Length - 1 Step 2
+            Dim raw As Byte() = entries(i + 1), packed As Byte() = raw.Clone()
+            Call New RePak().CompressBytes(packed)
+            index.Write(packed.Length) : index.Write(raw.Length) : index.Write(CInt(data.Position)) : index.Write(New Byte(23) {})
+            index.Write(entries(i).Length + 1) : index.Write(Bytes(entries(i))) : index.Write(CByte(0))
+            body.Write(packed)
+        Next
+        Dim header As Byte() = Bytes("MCPK").Concat(New Byte(27) {}).Concat(BitConverter.GetBytes(CInt(data.Position))).Concat(BitConverter.GetBytes(entries.Length \ 2)).ToArray()
+        body.Write(Unpak.RC4EnDeCrypt(table.ToArray(), New Byte(15) {}))
+        Dim all As Byte() = data.ToArray()
+        header.CopyTo(all, 0)
+        Return all
+    End Function
+
+    <Fact>
+    Public Sub UnpackWritesEntriesTexturesAndFileNameDat()
+        Dim l1 As Byte() = Bytes(New String("."c, 87) & "Bridge, bridge")
+        Dim archive = Put("bridge.sgbin", Sgbin("bridge_l1", l1, "graph.bin", Bytes("graph of the bridge"), "roof", Wrapped(Texture)))
+        Dim tool = Forms.FormSgbinUnpak
+        tool.Show()
+        tool.TextBox1.Text = archive
+        tool.TextBox2.Text = Path.Combine(Work, "out")
+        tool.ButtonDecompress.PerformClick()
+
+        Dim folder = Path.Combine(Work, "out", "bridge")
+        Assert.Equal(l1, File.ReadAllBytes(Path.Combine(folder, "bridge_l1")))
+        Assert.Equal(Bytes("graph of the bridge"), File.ReadAllBytes(Path.Combine(folder, "graph.bin")))
+        Assert.Equal(Texture, File.ReadAllBytes(Path.Combine(folder, "(DXT1)roof.dds")))
+        Dim dat = File.ReadAllText(Path.Combine(folder, "FileName.dat"))
+        Assert.Contains("OriginalName=bridge_l1", dat)
+        Assert.Contains("OriginalNameMinMaj=Bridge", dat)
+        Assert.True(tool.ButtonDecompress.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub RepackWritesTheSgbinUnderTheNewName()
+        Put("bridge/bridge_l1", Bytes(New String("."c, 87) & "Bridge, bridge"))
+        Put("bridge/bridge_l2", Bytes("second level of the bridge"))
+        Put("bridge/graph.bin", Bytes("Bridge bridge"))
+        Put("bridge/bridge.sg", Bytes("scene of the bridge"))
+        Put("bridge/(DXT1)roof.dds", Texture)
+        Put("bridge/FileName.dat", Bytes("[SGBINinfo]" & vbCrLf & "OriginalName=bridge_l1" & vbCrLf & "OriginalNameMinMaj=Bridge" & vbCrLf))
+        Dim answer = Forms.InputBoxSgbinRepak
+        AddHandler answer.Shown, Sub()
+                                     answer.TextBox1.Text = "castle"
+                                     answer.OK_Button.PerformClick()
+                                 End Sub
+        Dim tool = Forms.FormSgbinRepak
+        tool.Show()
+        tool.TextBox1.Text = Path.Combine(Work, "bridge")
+        tool.TextBox2.Text = Work
+        tool.ButtonCompress.PerformClick()
+
+        Dim version, built As Integer
+        Assert.Equal({"castle.sg", "castle_l1", "castle_l2", "graph.bin", "roof"}, TableNames(Path.Combine(Work, "castle.sgbin"), version, built).OrderBy(Function(n) n, StringComparer.Ordinal))
+        Call New SgbinUnpak().SGBINunPak(Path.Combine(Work, "castle.sgbin"), Path.Combine(Work, "out"))
+        Dim folder = Path.Combine(Work, "out", "castle")
+        Assert.Equal(New String("."c, 87) & "Castle, castle", File.ReadAllText(Path.Combine(folder, "castle_l1")))
+        Assert.Equal("Castle castle", File.ReadAllText(Path.Combine(folder, "graph.bin")))
+        Assert.Equal("scene of the castle", File.ReadAllText(Path.Combine(folder, "castle.sg")))
+        Assert.Equal(Texture, File.ReadAllBytes(Path.Combine(folder, "(DXT1)roof.dds")))
+    End Sub
+
+    <Fact>
+    Public Sub RepackWithoutFileNameDatAndUnpackOfANonArchiveWriteNothing()
+        Put("bridge/bridge_l1", Bytes("bridge"))
+        Dim repack = Forms.FormSgbinRepak
+        repack.Show()
+        repack.TextBox1.Text = Path.Combine(Work, "bridge")
+        repack.TextBox2.Text = Work
+        repack.ButtonCompress.PerformClick()
+        Assert.Empty(Directory.GetFiles(Work, "*.sgbin"))
+
+        Dim unpack = Forms.FormSgbinUnpak
+        unpack.Show()
+        unpack.TextBox1.Text = Put("fake.sgbin", Bytes("RIFF" & New String("x"c, 60)))
+        unpack.TextBox2.Text = Path.Combine(Work, "out")
+        unpack.ButtonDecompress.PerformClick()
+        Assert.False(Directory.Exists(Path.Combine(Work, "out")))
+    End Sub
+
+    <Fact>
+    Public Sub NewNameBoxCountsDownUntilTheNameHasTheLength()
+        Forms.FormSgbinRepak.NewNameMaxLength = 6
+        Dim box = Forms.InputBoxSgbinRepak
+        box.Show()
+        Assert.False(box.OK_Button.Enabled)
+        Assert.Equal("6", box.OK_Button.Text)
+        box.TextBox1.Text = "cas"
+        Assert.False(box.OK_Button.Enabled)
+        Assert.Equal("3", box.OK_Button.Text)
+        box.TextBox1.Text = "castle"
+        Assert.True(box.OK_Button.Enabled)
+        Assert.Equal("OK", box.OK_Button.Text)
+    End Sub
+End Class
