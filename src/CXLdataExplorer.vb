@@ -217,7 +217,8 @@ Public Class CXLdataExplorer
 
     Private Sub EditionEditeurExterneToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
         Dim nomfichier As String = ""
-        nomfichier = TreeView1.SelectedNode.FullPath & "\" & ListView1.FocusedItem.Text
+        ' The editor is another program, so the path it gets uses the platform's separator.
+        nomfichier = (TreeView1.SelectedNode.FullPath & "\" & ListView1.FocusedItem.Text).Replace("\", IO.Path.DirectorySeparatorChar)
         Dim extension = My.Computer.FileSystem.GetFileInfo(nomfichier).Extension.ToLower
         If Not FileLen(nomfichier) = 0 Then
             'Editeur Images

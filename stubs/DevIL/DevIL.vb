@@ -37,7 +37,8 @@ Namespace DevIL
         End Sub
 
         ''' <summary>
-        ''' Loads any image that DevIL reads; Nothing when it cannot.
+        ''' Loads any image that DevIL reads; Nothing when it cannot. As under Windows, a backslash in
+        ''' the path is a separator.
         ''' </summary>
         Public Shared Function LoadBitmap(ByVal path As String) As Bitmap
             ilInit()
@@ -46,7 +47,7 @@ Namespace DevIL
             Dim image As Integer = ilGenImage()
             ilBindImage(image)
             Try
-                If ilLoadImage(path) = 0 OrElse ilConvertImage(IL_BGRA, IL_UNSIGNED_BYTE) = 0 Then Return Nothing
+                If ilLoadImage(path.Replace("\"c, IO.Path.DirectorySeparatorChar)) = 0 OrElse ilConvertImage(IL_BGRA, IL_UNSIGNED_BYTE) = 0 Then Return Nothing
                 Dim width As Integer = ilGetInteger(IL_IMAGE_WIDTH)
                 Dim height As Integer = ilGetInteger(IL_IMAGE_HEIGHT)
                 Dim result As New Bitmap(width, height, PixelFormat.Format32bppArgb)
