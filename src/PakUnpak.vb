@@ -329,7 +329,7 @@ Public Class PakUnpak
     End Sub
 
     Private Sub AideToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AideToolStripMenuItem1.Click
-        Dim helpfile As String = Application.StartupPath & "\Aide\French.html"
+        Dim helpfile As String = IO.Path.Combine(Application.StartupPath, "Aide", "French.html")
         If langue = "French" Then
             Process.Start(helpfile)
         End If
