@@ -51,7 +51,7 @@ Public Class Options
     ''' <summary>
     ''' Each browse button ButtonN fills the folder box TextBoxN.
     ''' </summary>
-    Private Sub Parcourir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click, Button2.Click, Button3.Click, Button4.Click, Button5.Click, Button6.Click, Button7.Click
+    Private Sub Parcourir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click, Button2.Click, Button4.Click, Button5.Click, Button6.Click, Button7.Click
         Dim Dossier As TextBox = Controls(sender.Name.Replace("Button", "TextBox"))
         FolderBrowserDialog1.SelectedPath = Dossier.Text
         If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
