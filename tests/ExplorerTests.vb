@@ -64,18 +64,13 @@ Public Class ExplorerTests
 
     <Fact>
     Public Sub EditorItemRunsTheTextEditorWithTheFilePath()
-        Dim editor = Put("editor.sh", Bytes("#!/bin/sh" & vbLf & "echo ""$1"" > """ & Path.Combine(Work, "opened") & """" & vbLf))
-        Process.Start("chmod", "+x """ & editor & """").WaitForExit()
+        Dim editor = Path.Combine(Work, "editor.sh")
+        Recorder(editor, "$1")
         Dim notes = Put("maps/notes.txt", Bytes("notes"))
         Dim tool = Explorer("[ExternalEditors]", "Text Editor=" & editor)
         tool.TreeView1.SelectedNode = tool.TreeView1.Nodes(0).Nodes(0)
         SelectFile(tool, "notes.txt")
         tool.MenuItem2.PerformClick()
-        Dim opened = Path.Combine(Work, "opened")
-        For wait As Integer = 1 To 50
-            If File.Exists(opened) AndAlso File.ReadAllText(opened) <> "" Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.Equal(notes, File.ReadAllText(opened).Trim())
+        Assert.Equal(notes, Recorded())
     End Sub
 End Class

@@ -56,6 +56,23 @@ Public MustInherit Class Harness
         Return names
     End Function
 
+    ''' <summary>Writes an executable shell script that records $0 or $1 in the work folder's file "opened".</summary>
+    Protected Sub Recorder(script As String, argument As String)
+        Directory.CreateDirectory(Path.GetDirectoryName(script))
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo """ & argument & """ > """ & Path.Combine(Work, "opened") & """" & vbLf)
+        Process.Start("chmod", "+x """ & script & """").WaitForExit()
+    End Sub
+
+    ''' <summary>What the recorder wrote, waiting for the program that runs it.</summary>
+    Protected Function Recorded() As String
+        Dim opened = Path.Combine(Work, "opened")
+        For wait As Integer = 1 To 50
+            If File.Exists(opened) AndAlso File.ReadAllText(opened) <> "" Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return File.ReadAllText(opened).Trim()
+    End Function
+
     ''' <summary>The main window as the program holds it, loaded from the App.ini in place now.</summary>
     Protected Function MainWindow() As CitiesXL_PakUnpak.PakUnpak
         Dim main = Forms.PakUnpak

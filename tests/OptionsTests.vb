@@ -62,17 +62,11 @@ Public Class OptionsTests
         ' swapped for a script that records the path it is started with.
         Dim page = Path.Combine(ProgramDir, "Aide", "French.html")
         Dim html = File.ReadAllBytes(page)
-        Dim opened = Path.Combine(Work, "opened")
         Try
-            File.WriteAllText(page, "#!/bin/sh" & vbLf & "echo ""$0"" > """ & opened & """" & vbLf)
-            Process.Start("chmod", "+x """ & page & """").WaitForExit()
+            Recorder(page, "$0")
             WriteIni("[Language]", "Default=French")
             MainWindow().AideToolStripMenuItem1.PerformClick()
-            For wait As Integer = 1 To 50
-                If File.Exists(opened) AndAlso File.ReadAllText(opened) <> "" Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Equal(page, File.ReadAllText(opened).Trim())
+            Assert.Equal(page, Recorded())
         Finally
             File.WriteAllBytes(page, html)
             Process.Start("chmod", "-x """ & page & """").WaitForExit()
