@@ -81,6 +81,10 @@ Partial Class PakUnpak
         Me.Button2.Name = "Button2"
         Me.Button2.UseVisualStyleBackColor = True
         '
+        'FolderBrowserDialog1
+        '
+        resources.ApplyResources(Me.FolderBrowserDialog1, "FolderBrowserDialog1")
+        '
         'TextBox1
         '
         Me.TextBox1.BackColor = System.Drawing.SystemColors.Info

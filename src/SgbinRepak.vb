@@ -102,16 +102,16 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
 
 #Region "test"
     ''' <summary>
-    ''' Encoding.Default is the system ANSI code page. It must match ByteArrayToString for text to
-    ''' round-trip.
+    ''' ISO-8859-1 maps each byte to one character and back, so binary files round-trip. It must
+    ''' match ByteArrayToString.
     ''' </summary>
     Public Shared Function StrToByteArray(ByVal str As String) As Byte()
-        Dim encoding As Encoding = encoding.Default
+        Dim encoding As Encoding = encoding.GetEncoding("ISO-8859-1")
         Return encoding.GetBytes(str)
     End Function
 
     Function ByteArrayToString(ByVal bytArray As Byte()) As String
-        Dim encoding As Encoding = encoding.Default
+        Dim encoding As Encoding = encoding.GetEncoding("ISO-8859-1")
         Dim result As String = encoding.GetString(bytArray)
         Return result
     End Function
@@ -549,7 +549,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 ' Only the file name is stored; folder names are dropped.
                 NameTabs(Filetab) = Right(FullName(Filetab), Len(FullName(Filetab)) - LastSeparator - 1)
                 ' The +1 counts the zero byte written after the name. It matches the byte count
-                ' only while Encoding.Default is a single-byte code page.
+                ' because ISO-8859-1 is a single-byte encoding.
                 NameTabs_Position(Filetab) = Len(NameTabs(Filetab)) + 1
                 ' Filetab stays below FTDatSize, so the value runs from 0 to 99.
                 ProgressBarStatus = CInt(Filetab / FTDatSize * 100)

@@ -51,8 +51,9 @@ Public Class SgbinTests
     End Sub
 
     <Fact>
-    Public Sub RepackWritesTheSgbinUnderTheNewName()
-        Put("bridge/bridge_l1", Bytes(New String("."c, 87) & "Bridge, bridge"))
+    Public Sub RepackWritesTheSgbinUnderTheNewNameAndKeepsEveryOtherByte()
+        Dim everyByte As Byte() = Enumerable.Range(0, 256).Select(Function(b) CByte(b)).ToArray()
+        Put("bridge/bridge_l1", everyByte.Concat(Bytes("Bridge, bridge")).Concat(everyByte).ToArray())
         Put("bridge/bridge_l2", Bytes("second level of the bridge"))
         Put("bridge/graph.bin", Bytes("Bridge bridge"))
         Put("bridge/bridge.sg", Bytes("scene of the bridge"))
@@ -73,7 +74,7 @@ Public Class SgbinTests
         Assert.Equal({"castle.sg", "castle_l1", "castle_l2", "graph.bin", "roof"}, TableNames(Path.Combine(Work, "castle.sgbin"), version, built).OrderBy(Function(n) n, StringComparer.Ordinal))
         Call New SgbinUnpak().SGBINunPak(Path.Combine(Work, "castle.sgbin"), Path.Combine(Work, "out"))
         Dim folder = Path.Combine(Work, "out", "castle")
-        Assert.Equal(New String("."c, 87) & "Castle, castle", File.ReadAllText(Path.Combine(folder, "castle_l1")))
+        Assert.Equal(everyByte.Concat(Bytes("Castle, castle")).Concat(everyByte).ToArray(), File.ReadAllBytes(Path.Combine(folder, "castle_l1")))
         Assert.Equal("Castle castle", File.ReadAllText(Path.Combine(folder, "graph.bin")))
         Assert.Equal("scene of the castle", File.ReadAllText(Path.Combine(folder, "castle.sg")))
         Assert.Equal(Texture, File.ReadAllBytes(Path.Combine(folder, "(DXT1)roof.dds")))
