@@ -104,6 +104,8 @@ Public Class CXLdataExplorer
 
         Dim nomfichier As String = ""
         m_bmp = Nothing
+        ' Reloading the tree or clearing the list leaves no selected folder or focused file.
+        If TreeView1.SelectedNode Is Nothing OrElse ListView1.FocusedItem Is Nothing Then Exit Sub
         ' Assumes the list shows the folder of the selected tree node.
         nomfichier = TreeView1.SelectedNode.FullPath & "\" & ListView1.FocusedItem.Text
         Dim extension = My.Computer.FileSystem.GetFileInfo(nomfichier).Extension.ToLower
@@ -200,6 +202,8 @@ Public Class CXLdataExplorer
     Private Sub ContextMenuStrip1_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
         ContextMenuStrip1.Items(0).Enabled = False
         ContextMenuStrip1.Items(1).Enabled = False
+        ' With no file focused yet, both items stay disabled.
+        If TreeView1.SelectedNode Is Nothing OrElse ListView1.FocusedItem Is Nothing Then Exit Sub
         Dim nomfichier As String = ""
         nomfichier = TreeView1.SelectedNode.FullPath & "\" & ListView1.FocusedItem.Text
         Dim extension = My.Computer.FileSystem.GetFileInfo(nomfichier).Extension.ToLower
@@ -245,7 +249,7 @@ Public Class CXLdataExplorer
         Dim secretfile As String = ""
         Dim Repertoire As String = ""
         secretfile = TreeView1.SelectedNode.FullPath & "\" & ListView1.FocusedItem.Text
-        FolderBrowserDialog2.ShowDialog()
+        If FolderBrowserDialog2.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         If Not FolderBrowserDialog2.SelectedPath Is Nothing Then
             Repertoire = FolderBrowserDialog2.SelectedPath
         End If

@@ -70,6 +70,7 @@ ByVal sFileName As String _
             If langue = "French" Then MsgBox("Vous devez aller dans le menu Options et sélectionner le dossier PAKS.", MsgBoxStyle.OkOnly, "Attention !")
             If langue = "English" Then MsgBox("Please go to Options and set up the PAKS folder.", MsgBoxStyle.OkOnly, "Warning !")
             Me.Close()
+            Exit Sub
         End If
 
         '*******************************
@@ -295,6 +296,7 @@ ByVal sFileName As String _
             Next
 
             Catch ex As UnauthorizedAccessException
+            Catch ex As IOException
         End Try
 
     End Sub

@@ -170,6 +170,7 @@ Public Class Cityexport
                 oListItem.SubItems.Add(ArrayOfCitiesFiles.Item(indexCity))
             Next
         Catch ex As UnauthorizedAccessException
+        Catch ex As IO.IOException
         End Try
     End Sub
 

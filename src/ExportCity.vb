@@ -273,7 +273,7 @@ Public Class ExportCity
         Dim value11 As Byte = 1
 
         shaMap = New SHA1CryptoServiceProvider()
-        currentSourceFileIn = System.IO.File.Open(FileList(0), FileMode.Open)
+        currentSourceFileIn = System.IO.File.Open(FileList(0), FileMode.Open, FileAccess.Read, FileShare.Read)
         currentSourceFileIn.Position = 0
 
         StampBin = shaMap.ComputeHash(currentSourceFileIn)

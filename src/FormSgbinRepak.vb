@@ -42,8 +42,7 @@ Public Class FormSgbinRepak
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        FolderBrowserDialog1.ShowDialog()
-        If (FolderBrowserDialog1.SelectedPath IsNot Nothing) Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             TextBox1.Text = FolderBrowserDialog1.SelectedPath
         End If
     End Sub
@@ -115,8 +114,7 @@ Public Class FormSgbinRepak
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        FolderBrowserDialog2.ShowDialog()
-        If (FolderBrowserDialog2.SelectedPath IsNot Nothing) Then
+        If FolderBrowserDialog2.ShowDialog() = DialogResult.OK Then
             TextBox2.Text = FolderBrowserDialog2.SelectedPath
         End If
     End Sub

@@ -7,8 +7,7 @@ Public Class FormSgbinUnpak
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        FolderBrowserDialog1.ShowDialog()
-        If (FolderBrowserDialog1.SelectedPath IsNot Nothing) Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             TextBox2.Text = FolderBrowserDialog1.SelectedPath
         End If
     End Sub

@@ -202,7 +202,7 @@ Public Class LVLRePak
         Dim OldAppParRapportLeDernier0 As Byte = 0
         Dim SHA1Mensura As New System.Security.Cryptography.SHA1CryptoServiceProvider()
         ' This is one implementation of the abstract class SHA1.
-        Dim FS As System.IO.FileStream = System.IO.File.Open(ft(0), FileMode.Open)
+        Dim FS As System.IO.FileStream = System.IO.File.Open(ft(0), FileMode.Open, FileAccess.Read, FileShare.Read)
         FS.Position = 0
         ' Hash of the uncompressed source file, stored in the table entry.
         Dim hash() As Byte = SHA1Mensura.ComputeHash(FS)

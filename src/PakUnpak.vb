@@ -51,7 +51,7 @@ Public Class PakUnpak
         lencourant = GetPrivateProfileString("DefaultPaths", "Compression Fichier Sortie", "c:\", strbuffer, lentotal, INIfile)
         CompDefaultFichierSortie = Microsoft.VisualBasic.Left(strbuffer, lencourant)
         ' Only the text box gets a file name appended. CompDefaultFichierSortie keeps the bare
-        ' folder until Button2 sets it.
+        ' folder; Button2 sets it to the folder of the chosen file.
         TextBox2.Text = CompDefaultFichierSortie & "\MOD_default.patch"
 
         lencourant = GetPrivateProfileString("DefaultPaths", "Decompression Fichier Source", "c:\", strbuffer, lentotal, INIfile)
@@ -104,12 +104,13 @@ Public Class PakUnpak
         SaveFileDialog1.InitialDirectory = CompDefaultFichierSortie
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             TextBox2.Text = SaveFileDialog1.FileName
+            ' The folder of the chosen file becomes the default folder.
+            CompDefaultFichierSortie = IO.Path.GetDirectoryName(TextBox2.Text)
         Else
             ' Cancelling discards any earlier choice and falls back to the default folder with
-            ' this file name.
-            TextBox2.Text = CompDefaultFichierSortie & "\xMOD_default.patch"
+            ' the file name of the start.
+            TextBox2.Text = CompDefaultFichierSortie & "\MOD_default.patch"
         End If
-        CompDefaultFichierSortie = TextBox2.Text
     End Sub
 
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged

@@ -188,39 +188,47 @@ Public Class RePak
         W = New BinaryWriter(ftp_out_rapide)
         W.Seek(48, SeekOrigin.Begin) 'On laisse la place pour ecrire l'entête HEADER + Lettre Verif + HASH SHA1"
         totaldata = 48
-        ' With no files the arrays are empty and this line throws IndexOutOfRangeException.
-        Pos(0) = 48 'Pour le premier occurence
+        ' With no files the arrays are empty, and the archive holds no entry.
+        If totalint > 0 Then Pos(0) = 48 'Pour le premier occurence
         PABF = 0
 
         'Ecriture des datas
-        For i = 0 To totalint - 1 Step 1
-            rf = New FileStream(CStr(ft.Item(i)), FileMode.Open, FileAccess.Read) ' On ouvre le fichier pour la lecture
-            buffer = New Byte(CInt(stp(i) - 1)) {}
-            rf.Seek(0, SeekOrigin.Begin) ' On se positionne au début du fichier
-            rf.Read(buffer, 0, CInt(stp(i)))
-            ' Result unchecked; a failed compression leaves raw bytes that are written as they
-            ' are.
-            Call CompressBytes(buffer)
+        ' A source that fails to open or read closes the archive and itself before the error
+        ' goes on.
+        Try
+            For i = 0 To totalint - 1 Step 1
+                rf = New FileStream(CStr(ft.Item(i)), FileMode.Open, FileAccess.Read) ' On ouvre le fichier pour la lecture
+                buffer = New Byte(CInt(stp(i) - 1)) {}
+                rf.Seek(0, SeekOrigin.Begin) ' On se positionne au début du fichier
+                rf.Read(buffer, 0, CInt(stp(i)))
+                ' Result unchecked; a failed compression leaves raw bytes that are written as they
+                ' are.
+                Call CompressBytes(buffer)
 
-            'Taille fichier compressé
-            Size(i) = buffer.Length
-            W.Write(buffer)
+                'Taille fichier compressé
+                Size(i) = buffer.Length
+                W.Write(buffer)
 
-            ' Offsets are a running sum: sizes 100 and 250 give 48, 148, 398. The guard keeps
-            ' Pos(i + 1) inside the array on the last file.
-            If i < totalint - 1 Then
-                totaldata = totaldata + Size(i)
-                Pos(i + 1) = totaldata
-            End If
-            rf.Close()
-            rf.Dispose()
-            progress = CInt(i / totalint * 100)
-            PakUnpak.ProgressBar.Value = progress
-            PakUnpak.Status.Text = "RePak (" & i + 1 & " / " & totalint & ") : " & Tph(i)
+                ' Offsets are a running sum: sizes 100 and 250 give 48, 148, 398. The guard keeps
+                ' Pos(i + 1) inside the array on the last file.
+                If i < totalint - 1 Then
+                    totaldata = totaldata + Size(i)
+                    Pos(i + 1) = totaldata
+                End If
+                rf.Close()
+                rf.Dispose()
+                progress = CInt(i / totalint * 100)
+                PakUnpak.ProgressBar.Value = progress
+                PakUnpak.Status.Text = "RePak (" & i + 1 & " / " & totalint & ") : " & Tph(i)
 
-            Application.DoEvents()
+                Application.DoEvents()
 
-        Next
+            Next
+        Catch
+            W.Close()
+            If rf IsNot Nothing Then rf.Close()
+            Throw
+        End Try
 
         Dim LauncherFT As System.IO.FileStream
         ' Temporary table file in the current directory, deleted at the end.
@@ -245,7 +253,7 @@ Public Class RePak
             Dim OldAppParRapportLeDernier0 As Byte = 0
             Dim SHA1Mensura As New System.Security.Cryptography.SHA1CryptoServiceProvider()
             ' This is one implementation of the abstract class SHA1.
-            Dim FS As System.IO.FileStream = System.IO.File.Open(ft(i3), FileMode.Open)
+            Dim FS As System.IO.FileStream = System.IO.File.Open(ft(i3), FileMode.Open, FileAccess.Read, FileShare.Read)
             FS.Position = 0
             ' SHA1 of each uncompressed source file.
             Dim hash() As Byte = SHA1Mensura.ComputeHash(FS)

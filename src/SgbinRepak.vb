@@ -291,7 +291,8 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 file_l1.Close()
                 file_l1.Dispose()
 
-                Kill(source & "\" & NomOriginalFileNamedat & "_l1")
+                ' Under the same name the file just written is the original, so it stays.
+                If NewNameByUser <> NomOriginalFileNamedat Then Kill(source & "\" & NomOriginalFileNamedat & "_l1")
             Next
             For Each ddsrenomme_l2 In My.Computer.FileSystem.GetFiles(source, FileIO.SearchOption.SearchTopLevelOnly, "*_l2")
 
@@ -322,7 +323,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 file_l2.Close()
                 file_l2.Dispose()
 
-                Kill(source & "\" & NomOriginalFileNamedat & "_l2")
+                If NewNameByUser <> NomOriginalFileNamedat Then Kill(source & "\" & NomOriginalFileNamedat & "_l2")
             Next
 
             For Each ddsrenomme_l3 In My.Computer.FileSystem.GetFiles(source, FileIO.SearchOption.SearchTopLevelOnly, "*_l3")
@@ -352,7 +353,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 End With
                 file_l3.Close()
                 file_l3.Dispose()
-                Kill(source & "\" & NomOriginalFileNamedat & "_l3")
+                If NewNameByUser <> NomOriginalFileNamedat Then Kill(source & "\" & NomOriginalFileNamedat & "_l3")
             Next
 
             For Each ddsrenomme_l4 In My.Computer.FileSystem.GetFiles(source, FileIO.SearchOption.SearchTopLevelOnly, "*_l4")
@@ -382,7 +383,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 file_l4.Close()
                 file_l4.Dispose()
 
-                Kill(source & "\" & NomOriginalFileNamedat & "_l4")
+                If NewNameByUser <> NomOriginalFileNamedat Then Kill(source & "\" & NomOriginalFileNamedat & "_l4")
             Next
             For Each ddsrenomme_graph In My.Computer.FileSystem.GetFiles(source, FileIO.SearchOption.SearchTopLevelOnly, "graph.bin")
                 DDS_graph = My.Computer.FileSystem.ReadAllBytes(ddsrenomme_graph)
@@ -459,9 +460,9 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 'lecture de chacun des ddsFile
                 ddsFileArray = My.Computer.FileSystem.ReadAllBytes(ddsFileTab.Item(Fileindex))
 
-                ' The wrapped array is the DDS length plus 12 bytes, with the DDS copied from
-                ' offset 10. A 1000-byte DDS gives 1012 bytes.
-                ReDim ddsFileArrayCc(ddsFileArray.Length - 1 + 10 + 2)
+                ' The wrapped array is the DDS length plus 16 bytes, with the DDS copied from
+                ' offset 10 and six closing bytes after it. A 1000-byte DDS gives 1016 bytes.
+                ReDim ddsFileArrayCc(ddsFileArray.Length - 1 + 10 + 6)
                 Dim ddsMyCiDdsSize2 As Integer = 0
                 ddsMyCiDdsSize2 = (ddsFileArray.Length)
                 ddsFileArrayCc(0) = 1
@@ -626,7 +627,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
 
                 'recupere le SHA1 de chacun des fichiers
                 SHAProvider = New SHA1CryptoServiceProvider
-                fichier = System.IO.File.Open(FullName(index), FileMode.Open)
+                fichier = System.IO.File.Open(FullName(index), FileMode.Open, FileAccess.Read, FileShare.Read)
                 fichier.Position = 0
                 ' The hash is taken from the uncompressed file on disk, not from the bytes written
                 ' to the archive.

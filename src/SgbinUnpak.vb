@@ -62,11 +62,12 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
 
     Public Function DDSfile(ByVal data() As Byte) As Byte()
         DDSformat = Nothing
-        Dim isDDS As String = Chr(data(10)) & Chr(data(11)) & Chr(data(12))
+        Dim isDDS As String = If(data.Length > 97, Chr(data(10)) & Chr(data(11)) & Chr(data(12)), "")
         If isDDS = "DDS" Then
             DDSformat = Chr(data(94)) & Chr(data(95)) & Chr(data(96)) & Chr(data(97))
-            Dim DDSdata(data.Length - 10 - 1 - 2) As Byte
-            Array.Copy(data, 10, DDSdata, 0, data.Length - 10 - 2)
+            ' Bytes 6 to 9 hold the texture's length; the bytes after it close the wrapper.
+            Dim DDSdata(BitConverter.ToInt32(data, 6) - 1) As Byte
+            Array.Copy(data, 10, DDSdata, 0, DDSdata.Length)
             Return DDSdata
         Else
             Return data
@@ -81,7 +82,7 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
         Return str
     End Function
 
-    Private Shared Function EntryOutputPath(ByVal baseFolder As String, ByVal entryName As String) As String
+    Friend Shared Function EntryOutputPath(ByVal baseFolder As String, ByVal entryName As String) As String
         Dim baseFull As String = Path.GetFullPath(baseFolder).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
         Dim fullPath As String = Path.GetFullPath(Path.Combine(baseFull, entryName))
         If Not fullPath.StartsWith(baseFull, StringComparison.OrdinalIgnoreCase) Then
@@ -229,15 +230,15 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
                         Select Case ret
                             Case Z_MEM_ERROR
                                 MsgBox("Insufficient memory", MsgBoxStyle.Exclamation, "Compression Error")
-                                GoTo CloseSource
+                                Exit Function
 
                             Case Z_BUF_ERROR
                                 MsgBox("Buffer too small", MsgBoxStyle.Exclamation, "Compression Error")
-                                GoTo CloseSource
+                                Exit Function
 
                             Case Z_DATA_ERROR
                                 MsgBox("Input file corrupted", MsgBoxStyle.Exclamation, "Compression Error")
-                                GoTo CloseSource
+                                Exit Function
 
                             Case Else
                                 ReDim Preserve uncompresseddata(finalsize - 1)
@@ -257,7 +258,7 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
 
                         End Select
                     Else
-                        uncompresseddata = DDSfile(uncompresseddata)
+                        compressedData = DDSfile(compressedData)
                         If DDSformat = "DXT1" Or DDSformat = "DXT5" Then
                             FileName = "(" & DDSformat & ")" & FileName & ".dds"
                         End If
@@ -309,6 +310,8 @@ CloseSource:
             Throw
         Catch oEX As Exception
             Throw
+        Finally
+            fsIn.Close()
         End Try
 
         If PakUnpak.langue = "French" Then

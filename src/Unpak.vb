@@ -238,20 +238,20 @@ Public Class Unpak
                         Select Case Me.UncompressByteArray(uncompressbytearray, sizefile, fileinput, longueurfilezip)
                             Case Z_MEM_ERROR
                                 MsgBox("Insufficient memory", MsgBoxStyle.Exclamation, "Compression Error")
-                                Exit For
+                                Return Nothing
                             Case Z_BUF_ERROR
                                 MsgBox("Buffer too small", MsgBoxStyle.Exclamation, "Compression Error")
-                                Exit For
+                                Return Nothing
                             Case Z_DATA_ERROR
                                 MsgBox("Input file corrupted", MsgBoxStyle.Exclamation, "Compression Error")
-                                Exit For
+                                Return Nothing
                         End Select
 
                         ReDim Preserve uncompressbytearray(sizefile - 1)
 
-                        Dim Voldir As String = Path.GetDirectoryName(lengthfilenamexxx)
-                        Directory.CreateDirectory(target + "\" + Voldir)
-                        Dim fs As FileStream = New FileStream(target + "\" + lengthfilenamexxx, FileMode.Create, FileAccess.Write)
+                        Dim Voldir As String = Path.GetDirectoryName(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx))
+                        Directory.CreateDirectory(Voldir)
+                        Dim fs As FileStream = New FileStream(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx), FileMode.Create, FileAccess.Write)
                         Dim bw As BinaryWriter = New BinaryWriter(fs)
                         With bw
                             .Write(uncompressbytearray)
@@ -259,9 +259,9 @@ Public Class Unpak
                         End With
                         fs.Close()
                     Else
-                        Dim Voldir As String = Path.GetDirectoryName(lengthfilenamexxx)
-                        Directory.CreateDirectory(target + "\" + Voldir)
-                        Dim fs As FileStream = New FileStream(target + "\" + lengthfilenamexxx, FileMode.Create, FileAccess.Write)
+                        Dim Voldir As String = Path.GetDirectoryName(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx))
+                        Directory.CreateDirectory(Voldir)
+                        Dim fs As FileStream = New FileStream(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx), FileMode.Create, FileAccess.Write)
                         Dim bw As BinaryWriter = New BinaryWriter(fs)
                         With bw
                             .Write(fileinput)
@@ -287,7 +287,8 @@ Public Class Unpak
             Throw
         Catch ex As Exception
             Throw
-
+        Finally
+            UnPakStream.Close()
         End Try
 
         If PakUnpak.langue = "French" Then

@@ -261,7 +261,7 @@ Public Function UnPak(ByVal source As String, ByVal target As String, ByVal City
 
                 If PosOfset1 < 0 OrElse PosOfset3 < 0 Then
                     MsgBox("Input file corrupted", MsgBoxStyle.Exclamation, "Compression Error")
-                    GoTo fin
+                    GoTo outcitiesxl
                 End If
 
                 ReDim BinaireCompresse(0 To PosOfset1 - 1)
@@ -276,13 +276,13 @@ Public Function UnPak(ByVal source As String, ByVal target As String, ByVal City
                     Select Case UncompressByteArray(FileCompressArray, PosOfset3, BinaireCompresse, PosOfset1)
                         Case Z_MEM_ERROR ' Insufficient memory
                             MsgBox("Insufficient memory", MsgBoxStyle.Exclamation, "Compression Error")
-                            GoTo fin
+                            GoTo outcitiesxl
                         Case Z_BUF_ERROR ' Destination buffer is too small.
                             MsgBox("Buffer too small", MsgBoxStyle.Exclamation, "Compression Error")
-                            GoTo fin
+                            GoTo outcitiesxl
                         Case Z_DATA_ERROR ' The source byte was corrupted.
                             MsgBox("Input file corrupted", MsgBoxStyle.Exclamation, "Compression Error")
-                            GoTo fin
+                            GoTo outcitiesxl
 
                         Case Else
                             ReDim Preserve FileCompressArray(0 To PosOfset3 - 1)
@@ -352,6 +352,8 @@ fin:
                 Throw
             Catch ex As Exception
                 Throw
+            Finally
+                s.Close()
             End Try
 
 

@@ -26,6 +26,13 @@ Public Class CityTests
         WriteIni("[Language]", "Default=" & language, "[SaveGame]", "Default Folder=" & Saves, "[PaksFolder]", "Default Folder=" & Paks)
     End Sub
 
+    ''' <summary>Puts the two mod patches that Ville Import asks for into the PAKS folder.</summary>
+    Private Sub CopyPatches()
+        For Each patch In {"YY_mod_carte_vierge.patch", "YY_modregion_base.patch"}
+            File.Copy(Path.Combine(ProgramDir, "mods", patch), Path.Combine(Paks, patch))
+        Next
+    End Sub
+
     ''' <summary>Exports the city of the list's row as the export button does once its file is chosen.</summary>
     Private Function Export(tool As Cityexport, row As Integer) As String
         Dim target = Path.Combine(Work, "export", tool.ListView1.Items(row).Text & ".cxlsav")
@@ -54,9 +61,7 @@ Public Class CityTests
     <Fact>
     Public Sub ImportListsTheSlotsAndWritesTheSaveAndItsEntry()
         Settings("Silent")
-        For Each patch In {"YY_mod_carte_vierge.patch", "YY_modregion_base.patch"}
-            File.Copy(Path.Combine(ProgramDir, "mods", patch), Path.Combine(Paks, patch))
-        Next
+        CopyPatches()
         Forms.Cityexport.Show()
         Forms.Cityexport.Button2.PerformClick()
         Dim archive = Export(Forms.Cityexport, 0)
@@ -81,15 +86,54 @@ Public Class CityTests
     End Sub
 
     <Fact>
+    Public Sub ImportOfACorruptSaveSaysSoAndNotThatTheCityIsImported()
+        Settings("French")
+        MainWindow()
+        CopyPatches()
+        Dim archive As String = Nothing
+        Answering(False, Sub()
+                             Forms.Cityexport.Show()
+                             Forms.Cityexport.Button2.PerformClick()
+                             archive = Export(Forms.Cityexport, 0)
+                         End Sub)
+        Dim corrupt = File.ReadAllBytes(archive)
+        Array.Copy(Enumerable.Repeat(CByte(255), 8).ToArray(), 0, corrupt, 48, 8)
+        File.WriteAllBytes(archive, corrupt)
+        Dim cities = File.ReadAllBytes(Path.Combine(Saves, "cities.cxl"))
+
+        Dim tool = Forms.CityImport
+        tool.Show()
+        tool.Button4.PerformClick()
+        tool.TextBox2.Text = archive
+        tool.TextBox3.Text = "Ma Ville"
+        tool.ListView1.Items(3).Selected = True
+        Dim boxes = Answering(False, AddressOf tool.Button3.PerformClick)
+        Assert.Contains("Compression Error", boxes)
+        Assert.DoesNotContain("Job Terminé", boxes)
+        Assert.Equal(cities, File.ReadAllBytes(Path.Combine(Saves, "cities.cxl")))
+    End Sub
+
+    <Fact>
+    Public Sub ListingAFolderWithoutCitiesCxlLeavesBothListsEmpty()
+        Settings("Silent")
+        CopyPatches()
+        File.Delete(Path.Combine(Saves, "cities.cxl"))
+        Forms.Cityexport.Show()
+        Forms.Cityexport.Button2.PerformClick()
+        Assert.Empty(Forms.Cityexport.ListView1.Items)
+        Forms.CityImport.Show()
+        Forms.CityImport.Button4.PerformClick()
+        Assert.Empty(Forms.CityImport.ListView1.Items)
+    End Sub
+
+    <Fact>
     Public Sub ImportClosesWithoutThePatchesAndImportsNothingWithAnEmptyField()
         Settings("Silent")
         Dim tool = Forms.CityImport
         tool.Show()
         Assert.True(tool.IsDisposed OrElse Not tool.Visible)
 
-        For Each patch In {"YY_mod_carte_vierge.patch", "YY_modregion_base.patch"}
-            File.Copy(Path.Combine(ProgramDir, "mods", patch), Path.Combine(Paks, patch))
-        Next
+        CopyPatches()
         Dim cities = File.ReadAllBytes(Path.Combine(Saves, "cities.cxl"))
         tool = Forms.CityImport
         tool.Show()

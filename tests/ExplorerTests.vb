@@ -63,6 +63,33 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub FileMenuUnpacksTheSgbinIntoTheChosenFolderOnly()
+        Dim raw As Byte() = Bytes("graph of the lamp")
+        Call New CitiesXL_PakUnpak.RePak().CompressBytes(raw)
+        Dim table As Byte() = BitConverter.GetBytes(raw.Length).Concat(BitConverter.GetBytes(17)).Concat(BitConverter.GetBytes(48)).Concat(New Byte(23) {}).Concat(BitConverter.GetBytes(10)).Concat(Bytes("graph.bin")).Concat({CByte(0)}).ToArray()
+        Put("lamp.sgbin", Bytes("MCPK").Concat(New Byte(27) {}).Concat(BitConverter.GetBytes(48 + raw.Length)).Concat(BitConverter.GetBytes(1)).Concat(New Byte(7) {}).Concat(raw).Concat(CitiesXL_PakUnpak.Unpak.RC4EnDeCrypt(table, New Byte(15) {})).ToArray())
+        Dim tool = Explorer()
+        tool.TreeView1.SelectedNode = tool.TreeView1.Nodes(0)
+        ' Before a file has the focus, the menu opens with both items disabled.
+        tool.ContextMenuStrip1.Show(tool.ListView1, Point.Empty)
+        Assert.False(tool.ContextMenuStrip1.Items(0).Enabled OrElse tool.ContextMenuStrip1.Items(1).Enabled)
+        tool.ContextMenuStrip1.Close()
+
+        SelectFile(tool, "lamp.sgbin")
+        tool.ContextMenuStrip1.Show(tool.ListView1, Point.Empty)
+        Assert.True(tool.ContextMenuStrip1.Items(0).Enabled)
+        tool.ContextMenuStrip1.Close()
+        Dim out = Path.Combine(Work, "out")
+        tool.FolderBrowserDialog2.SelectedPath = out
+        Directory.CreateDirectory(out)
+        Answering(False, AddressOf tool.MenuItem1.PerformClick)
+        Assert.Equal("graph of the lamp", File.ReadAllText(Path.Combine(out, "lamp", "graph.bin")))
+        Directory.Delete(out, True)
+        Answering(True, AddressOf tool.MenuItem1.PerformClick)
+        Assert.False(Directory.Exists(out))
+    End Sub
+
+    <Fact>
     Public Sub EditorItemRunsTheTextEditorWithTheFilePath()
         Dim editor = Path.Combine(Work, "editor.sh")
         Recorder(editor, "$1")

@@ -73,6 +73,30 @@ Public MustInherit Class Harness
         Return File.ReadAllText(opened).Trim()
     End Function
 
+    ''' <summary>
+    ''' Runs the action while each modal window that it opens, a message box or a file or folder
+    ''' dialog, is answered with its accept button, or with its cancel button where there is one and
+    ''' cancel is set. Gives the windows' titles in order.
+    ''' </summary>
+    Protected Shared Function Answering(cancel As Boolean, action As Action) As List(Of String)
+        Dim titles As New List(Of String)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each window In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToArray()
+                                       titles.Add(window.Text)
+                                       Dim answer = If(If(cancel, window.CancelButton, Nothing), window.AcceptButton)
+                                       answer.PerformClick()
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+        Return titles
+    End Function
+
     ''' <summary>The main window as the program holds it, loaded from the App.ini in place now.</summary>
     Protected Function MainWindow() As CitiesXL_PakUnpak.PakUnpak
         Dim main = Forms.PakUnpak

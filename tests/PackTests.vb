@@ -14,7 +14,10 @@ Public Class PackTests
         Dim main = MainWindow()
         main.TextBox1.Text = Path.Combine(Work, "mod", "data")
         main.TextBox2.Text = Path.Combine(Work, "MOD_city.patch")
-        main.ButtonCompress.PerformClick()
+        ' A source that another program holds open for reading is read all the same.
+        Using held As New FileStream(Path.Combine(Work, "mod", "data", "b.bin"), FileMode.Open, FileAccess.Read, FileShare.Read)
+            main.ButtonCompress.PerformClick()
+        End Using
 
         Dim version, built As Integer
         Dim names = TableNames(Path.Combine(Work, "MOD_city.patch"), version, built)
@@ -42,6 +45,19 @@ Public Class PackTests
         main.ButtonCompress.PerformClick()
         Assert.False(File.Exists(Path.Combine(Work, "MOD_city.patch")))
         Assert.True(main.ButtonCompress.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheOutputFileGivesTheDefaultNameInTheLastChosenFolder()
+        WriteIni("[Language]", "Default=Silent", "[DefaultPaths]", "Compression Fichier Sortie=" & Work)
+        Directory.CreateDirectory(Path.Combine(Work, "mods"))
+        Dim main = MainWindow()
+        main.SaveFileDialog1.FileName = Path.Combine(Work, "mods", "MOD_city.patch")
+        Answering(False, AddressOf main.Button2.PerformClick)
+        Assert.Equal(Path.Combine(Work, "mods", "MOD_city.patch"), main.TextBox2.Text)
+        Answering(True, AddressOf main.Button2.PerformClick)
+        Assert.Equal(Path.Combine(Work, "mods") & "\MOD_default.patch", main.TextBox2.Text)
+        Assert.Equal(Path.Combine(Work, "mods"), main.SaveFileDialog1.InitialDirectory)
     End Sub
 
     <Fact>
