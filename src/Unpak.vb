@@ -233,6 +233,8 @@ Public Class Unpak
                     Dim lengthuncompress As Integer = sizefile + (sizefile * 0.1) + 12
                     Dim uncompressbytearray As Byte() = New Byte(lengthuncompress) {}
 
+                    ' A name that leads out of the target folder is refused here.
+                    Dim entrypath As String = SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx)
                     If longueurfilezip <> sizefile Then
                         ' Tests des retours d'erreur de l'uncompress
                         Select Case Me.UncompressByteArray(uncompressbytearray, sizefile, fileinput, longueurfilezip)
@@ -249,9 +251,9 @@ Public Class Unpak
 
                         ReDim Preserve uncompressbytearray(sizefile - 1)
 
-                        Dim Voldir As String = Path.GetDirectoryName(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx))
+                        Dim Voldir As String = Path.GetDirectoryName(entrypath)
                         Directory.CreateDirectory(Voldir)
-                        Dim fs As FileStream = New FileStream(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx), FileMode.Create, FileAccess.Write)
+                        Dim fs As FileStream = New FileStream(entrypath, FileMode.Create, FileAccess.Write)
                         Dim bw As BinaryWriter = New BinaryWriter(fs)
                         With bw
                             .Write(uncompressbytearray)
@@ -259,9 +261,9 @@ Public Class Unpak
                         End With
                         fs.Close()
                     Else
-                        Dim Voldir As String = Path.GetDirectoryName(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx))
+                        Dim Voldir As String = Path.GetDirectoryName(entrypath)
                         Directory.CreateDirectory(Voldir)
-                        Dim fs As FileStream = New FileStream(SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx), FileMode.Create, FileAccess.Write)
+                        Dim fs As FileStream = New FileStream(entrypath, FileMode.Create, FileAccess.Write)
                         Dim bw As BinaryWriter = New BinaryWriter(fs)
                         With bw
                             .Write(fileinput)

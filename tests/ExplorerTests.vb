@@ -64,10 +64,7 @@ Public Class ExplorerTests
 
     <Fact>
     Public Sub FileMenuUnpacksTheSgbinIntoTheChosenFolderOnly()
-        Dim raw As Byte() = Bytes("graph of the lamp")
-        Call New CitiesXL_PakUnpak.RePak().CompressBytes(raw)
-        Dim table As Byte() = BitConverter.GetBytes(raw.Length).Concat(BitConverter.GetBytes(17)).Concat(BitConverter.GetBytes(48)).Concat(New Byte(23) {}).Concat(BitConverter.GetBytes(10)).Concat(Bytes("graph.bin")).Concat({CByte(0)}).ToArray()
-        Put("lamp.sgbin", Bytes("MCPK").Concat(New Byte(27) {}).Concat(BitConverter.GetBytes(48 + raw.Length)).Concat(BitConverter.GetBytes(1)).Concat(New Byte(7) {}).Concat(raw).Concat(CitiesXL_PakUnpak.Unpak.RC4EnDeCrypt(table, New Byte(15) {})).ToArray())
+        Put("lamp.sgbin", Sgbin("graph.bin", Bytes("graph of the lamp")))
         Dim tool = Explorer()
         tool.TreeView1.SelectedNode = tool.TreeView1.Nodes(0)
         ' Before a file has the focus, the menu opens with both items disabled.

@@ -56,6 +56,28 @@ Public MustInherit Class Harness
         Return names
     End Function
 
+    ''' <summary>
+    ''' An MCPK archive of the named entries, each compressed by the program's packer, or stored as
+    ''' it is where that does not make it smaller.
+    ''' </summary>
+    Protected Shared Function Sgbin(ParamArray entries As Object()) As Byte()
+        Dim data As New MemoryStream(), table As New MemoryStream()
+        Dim body As New BinaryWriter(data), index As New BinaryWriter(table)
+        body.Write(New Byte(47) {})
+        For i As Integer = 0 To entries.Length - 1 Step 2
+            Dim raw As Byte() = entries(i + 1), packed As Byte() = raw.Clone()
+            If New CitiesXL_PakUnpak.RePak().CompressBytes(packed) >= raw.Length Then packed = raw
+            index.Write(packed.Length) : index.Write(raw.Length) : index.Write(CInt(data.Position)) : index.Write(New Byte(23) {})
+            index.Write(entries(i).Length + 1) : index.Write(Bytes(entries(i))) : index.Write(CByte(0))
+            body.Write(packed)
+        Next
+        Dim header As Byte() = Bytes("MCPK").Concat(New Byte(27) {}).Concat(BitConverter.GetBytes(CInt(data.Position))).Concat(BitConverter.GetBytes(entries.Length \ 2)).ToArray()
+        body.Write(CitiesXL_PakUnpak.Unpak.RC4EnDeCrypt(table.ToArray(), New Byte(15) {}))
+        Dim all As Byte() = data.ToArray()
+        header.CopyTo(all, 0)
+        Return all
+    End Function
+
     ''' <summary>Writes an executable shell script that records $0 or $1 in the work folder's file "opened".</summary>
     Protected Sub Recorder(script As String, argument As String)
         Directory.CreateDirectory(Path.GetDirectoryName(script))

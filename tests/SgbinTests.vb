@@ -14,28 +14,6 @@ Public Class SgbinTests
         Return New Byte() {1, 0, 0, 128, 190, 190}.Concat(BitConverter.GetBytes(dds.Length)).Concat(dds).Concat({CByte(237), CByte(237)}).ToArray()
     End Function
 
-    ''' <summary>
-    ''' An MCPK archive of the named entries, each compressed by the program's packer, or stored as
-    ''' it is where that does not make it smaller.
-    ''' </summary>
-    Private Shared Function Sgbin(ParamArray entries As Object()) As Byte()
-        Dim data As New MemoryStream(), table As New MemoryStream()
-        Dim body As New BinaryWriter(data), index As New BinaryWriter(table)
-        body.Write(New Byte(47) {})
-        For i As Integer = 0 To entries.Length - 1 Step 2
-            Dim raw As Byte() = entries(i + 1), packed As Byte() = raw.Clone()
-            If New RePak().CompressBytes(packed) >= raw.Length Then packed = raw
-            index.Write(packed.Length) : index.Write(raw.Length) : index.Write(CInt(data.Position)) : index.Write(New Byte(23) {})
-            index.Write(entries(i).Length + 1) : index.Write(Bytes(entries(i))) : index.Write(CByte(0))
-            body.Write(packed)
-        Next
-        Dim header As Byte() = Bytes("MCPK").Concat(New Byte(27) {}).Concat(BitConverter.GetBytes(CInt(data.Position))).Concat(BitConverter.GetBytes(entries.Length \ 2)).ToArray()
-        body.Write(Unpak.RC4EnDeCrypt(table.ToArray(), New Byte(15) {}))
-        Dim all As Byte() = data.ToArray()
-        header.CopyTo(all, 0)
-        Return all
-    End Function
-
     <Fact>
     Public Sub UnpackWritesEntriesTexturesAndFileNameDat()
         Dim l1 As Byte() = Bytes(New String("."c, 87) & "Bridge, bridge")
