@@ -125,39 +125,35 @@ Public Class LVLRePak
 
         'Total File FT.DAT
         Dim Tph(ft.Count - 1) As String
-        Dim Filelength_L(ft.Count - 1) As Integer
+        Dim NameLength(ft.Count - 1) As Integer
         Dim ZSize(ft.Count - 1) As Integer
         Dim Pos(ft.Count - 1) As Integer
 
         'Nom du fichier dans la table
         Tph(0) = CStr(System.IO.Path.PathSeparator)
-        Dim p111 As Integer
+        Dim LastSeparator As Integer
         ' Index of the last separator, 0 when there is none, so Right keeps only the file name.
-        p111 = InStrRev(CStr(ft.Item(0)), IO.Path.DirectorySeparatorChar, -1, CompareMethod.Binary)
-        Tph(0) = Right(CStr(ft.Item(0)), Len(ft.Item(0)) - p111)
+        LastSeparator = InStrRev(CStr(ft.Item(0)), IO.Path.DirectorySeparatorChar, -1, CompareMethod.Binary)
+        Tph(0) = Right(CStr(ft.Item(0)), Len(ft.Item(0)) - LastSeparator)
         ' Counts the zero byte written after the name; "city.lvl" gives 9.
-        Filelength_L(0) = Len(Tph(0)) + 1
+        NameLength(0) = Len(Tph(0)) + 1
 
         'HEADER CREATION
         ''***************************
         Dim rf As FileStream
         Dim buffer() As Byte
-        Dim ftp_out_rapide As FileStream
+        Dim ArchiveStream As FileStream
         Dim W As BinaryWriter
         Dim WH As BinaryWriter
         Dim bufferFT() As Byte
 
-        Dim PB As Integer
-        Dim PABF As Integer
-
         'Definition Type
-        ftp_out_rapide = New FileStream(target, FileMode.Create, FileAccess.Write)
-        W = New BinaryWriter(ftp_out_rapide)
+        ArchiveStream = New FileStream(target, FileMode.Create, FileAccess.Write)
+        W = New BinaryWriter(ArchiveStream)
         ' Data starts at 48; the header written at the end fills bytes 0 to 39 only.
         W.Seek(48, SeekOrigin.Begin) 'On laisse la place pour ecrire l'entête HEADER + Lettre Verif + HASH SHA1"
         totaldata = 48
         Pos(0) = 48 'Pour le premier occurence
-        PABF = 0
 
         'Ecriture des datas
         rf = New FileStream(CStr(ft.Item(0)), FileMode.Open, FileAccess.Read) ' On ouvre le fichier pour la lecture
@@ -179,90 +175,81 @@ Public Class LVLRePak
 
         ''********************************************
 
-        Dim LauncherFT As System.IO.FileStream
+        Dim TableStream As System.IO.FileStream
         ' Temporary table file in the current directory, read back below and deleted after the
         ' header is written.
-        LauncherFT = New FileStream("FT.dat", FileMode.Create, FileAccess.Write) '
-        WH = New BinaryWriter(LauncherFT)
+        TableStream = New FileStream("FT.dat", FileMode.Create, FileAccess.Write) '
+        WH = New BinaryWriter(TableStream)
         WH.Seek(0, SeekOrigin.Begin) 'On commence à ±0 de l'entête HEADER
-        Dim DataModet As Integer
-        Dim ABS As Integer
-        Dim ArmyModet As Integer
+        Dim OriginalSize As Integer
 
-        DataModet = 0
-        DataModet = ZSize(0)
-        ArmyModet = 0
-        ArmyModet = stp(0)
-        ABS = 0
-        ABS = Pos(0)
-        PB = 0
-        PB = Filelength_L(0)
+        OriginalSize = stp(0)
         bufferFT = StrToByteArray(Tph(0))
-        Dim num44 As Byte = 1
-        Dim OldAppParRapportLeDernier0 As Byte = 0
-        Dim SHA1Mensura As New System.Security.Cryptography.SHA1CryptoServiceProvider()
+        Dim Unknown02 As Byte = 1
+        Dim Zero As Byte = 0
+        Dim SHA1Provider As New System.Security.Cryptography.SHA1CryptoServiceProvider()
         ' This is one implementation of the abstract class SHA1.
         Dim FS As System.IO.FileStream = System.IO.File.Open(ft(0), FileMode.Open, FileAccess.Read, FileShare.Read)
         FS.Position = 0
         ' Hash of the uncompressed source file, stored in the table entry.
-        Dim hash() As Byte = SHA1Mensura.ComputeHash(FS)
+        Dim hash() As Byte = SHA1Provider.ComputeHash(FS)
         FS.Close()
         FS.Dispose()
         ''***************************
         With WH 'On Crée la table
             ' Entry layout: compressed size, original size, offset, 20-byte hash, four flag bytes,
             ' name length, name bytes, zero. That is 41 bytes plus the name.
-            .Write(DataModet) 'ZSize
-            .Write(ArmyModet) 'Size
-            .Write(ABS) 'POS
+            .Write(ZSize(0)) 'ZSize
+            .Write(OriginalSize) 'Size
+            .Write(Pos(0)) 'POS
             'ECRITURE SHA
             .Write(hash) '20 OCTETS
-            .Write(OldAppParRapportLeDernier0) '1 octet
-            .Write(num44) '1 octet
-            .Write(OldAppParRapportLeDernier0) '1 octet
-            .Write(OldAppParRapportLeDernier0) '1 octet
-            .Write(PB) '4 octets
+            .Write(Zero) '1 octet
+            .Write(Unknown02) '1 octet
+            .Write(Zero) '1 octet
+            .Write(Zero) '1 octet
+            .Write(NameLength(0)) '4 octets
             .Write(bufferFT) 'FileName
-            .Write(OldAppParRapportLeDernier0) '1 octet (Zero)
+            .Write(Zero) '1 octet (Zero)
         End With
         Application.DoEvents()
         WH.Close()
-        LauncherFT.Close()
-        LauncherFT.Dispose()
+        TableStream.Close()
+        TableStream.Dispose()
 
-        Dim DECRYPTED() As Byte 'ref : http://www.vbforums.com/showthread.php?205250-VB-RC4-String-Encryption-Decryption
-        DECRYPTED = My.Computer.FileSystem.ReadAllBytes("FT.dat")
+        Dim Table() As Byte 'ref : http://www.vbforums.com/showthread.php?205250-VB-RC4-String-Encryption-Decryption
+        Table = My.Computer.FileSystem.ReadAllBytes("FT.dat")
 
         Dim Key2() As Byte = {&H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0}
         ' Encrypts in place, so the return value is not needed.
-        RC4EnDeCrypt(DECRYPTED, Key2)
+        RC4EnDeCrypt(Table, Key2)
 
-        Dim TotalLauncher As Integer = 0
+        Dim TableOffset As Integer = 0
         ' W must be closed first so its buffered data reaches disk and FileLen gives the table
         ' offset.
         W.Close()
-        TotalLauncher = FileLen(target)
+        TableOffset = FileLen(target)
 
-        ' her e Copy section launcher
-        Dim WH5 As System.IO.FileStream
-        WH5 = New FileStream(target, FileMode.Open, FileAccess.Write)
+        ' Here the table section is appended
+        Dim AppendStream As System.IO.FileStream
+        AppendStream = New FileStream(target, FileMode.Open, FileAccess.Write)
         Dim W2 As BinaryWriter
-        W2 = New BinaryWriter(WH5)
+        W2 = New BinaryWriter(AppendStream)
         W2.Seek(0, SeekOrigin.End)
-        W2.Write(DECRYPTED)
+        W2.Write(Table)
         W2.Close()
 
         ' Focus section header pour écrire !
         'Ref : http://www.snippetscenter.com/FileOperations/Create-SHA1-Checksum-in-VB-net-handgefertigte-SHA1-Prf.html
 
         ' Verbose calculating of SHA1 of FileTable
-        Dim SHA1Mensura2 As New System.Security.Cryptography.SHA1CryptoServiceProvider()
+        Dim SHA1Provider2 As New System.Security.Cryptography.SHA1CryptoServiceProvider()
         ' This is one implementation of the abstract class SHA1.
         Dim FSA As System.IO.FileStream = System.IO.File.Open(target, FileMode.Open)
         ' Hash covers everything after the header slot, compressed data and encrypted table, so it
         ' must run after the table is appended.
         FSA.Position = 48
-        Dim hash2() As Byte = SHA1Mensura2.ComputeHash(FSA)
+        Dim hash2() As Byte = SHA1Provider2.ComputeHash(FSA)
         FSA.Close()
         FSA.Dispose()
 
@@ -273,47 +260,35 @@ Public Class LVLRePak
         W2.Seek(0, SeekOrigin.Begin)
 
 
-        Dim binvalue As String
-        binvalue = "MCPK"
-        Dim LL As Byte()
-        LL = StrToByteArray(binvalue)
-
-        Dim Num0 As Integer = 0
-        Num0 = version
-
-        Dim fort As Integer = 0
-        fort = built
-
-        Dim EnBloc As Integer = 0
-        ' One table entry.
-        EnBloc = cnt1
+        Dim Signature As Byte() = StrToByteArray("MCPK")
 
         With W2
 
             '0 a 3 -> MCPK Bin Value
-            .Write(LL) ' 4 Octets
+            .Write(Signature) ' 4 Octets
 
             '4 a 7  -> Version
-            .Write(Num0) ' 4 Octets
+            .Write(version) ' 4 Octets
 
             '8 a 11  -> Build
-            .Write(fort) ' 4 Octets
+            .Write(built) ' 4 Octets
 
             '12 a 31 -> HASH SHA1
             .Write(hash2) '20 Octets
 
             '32 a 35 -> Position de la table
-            .Write(TotalLauncher) ' 4 Octets
+            .Write(TableOffset) ' 4 Octets
 
             '36 a 39 -> FT Comptabilité
-            .Write(EnBloc) '4 Octets
+            ' One table entry.
+            .Write(cnt1) '4 Octets
 
         End With
         W2.Close()
 
         ' CLOSE ALL
-        ftp_out_rapide.Close()
-        ftp_out_rapide.Dispose()
+        ArchiveStream.Close()
+        ArchiveStream.Dispose()
         FileSystem.Kill("FT.dat")
         ' END OF CLOSE
         ''***************************

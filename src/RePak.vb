@@ -134,7 +134,7 @@ Public Class RePak
         Dim Tph(ft.Count - 1) As String
         Dim Pos(ft.Count - 1) As Integer
         Dim Size(ft.Count - 1) As Integer
-        Dim ZSize(ft.Count - 1) As Integer
+        Dim NameLength(ft.Count - 1) As Integer
 
         ''REORGANISATION DE L'ORDRE DES FICHIERS :(
         Dim totalint As Integer
@@ -145,18 +145,17 @@ Public Class RePak
         'Test sur Ordinateur Rapide :
         For i3 = 0 To totalint - 1 Step 1
             Tph(i3) = CStr(System.IO.Path.PathSeparator)
-            Dim p111 As Integer
+            Dim DataStart As Integer
 
             ' Position of the last "data" and separator, minus one so Right keeps "data\" itself. For
             ' "C:\mod\data\city\a.xml" it is 8 - 1 = 7, giving "data\city\a.xml". When absent, -1
             ' makes Right keep the whole path.
-            p111 = InStrRev(CStr(ft.Item(i3)), "data" & IO.Path.DirectorySeparatorChar, -1, CompareMethod.Binary) - 1
-            Tph(i3) = Right(CStr(ft.Item(i3)), Len(ft.Item(i3)) - p111)
+            DataStart = InStrRev(CStr(ft.Item(i3)), "data" & IO.Path.DirectorySeparatorChar, -1, CompareMethod.Binary) - 1
+            Tph(i3) = Right(CStr(ft.Item(i3)), Len(ft.Item(i3)) - DataStart)
             ' Table names use forward slashes.
             Tph(i3) = Replace(Tph(i3), "\", "/")
-            ' In this method ZSize holds the name length plus its zero byte; compressed sizes go
-            ' in Size.
-            ZSize(i3) = Len(Tph(i3)) + 1
+            ' The name length counts its zero byte; compressed sizes go in Size.
+            NameLength(i3) = Len(Tph(i3)) + 1
             ' Stays between 0 and 99 inside the loop; three files give 0, 33, 67.
             progress = CInt(i3 / totalint * 100)
             PakUnpak.ProgressBar.Value = progress
@@ -175,22 +174,18 @@ Public Class RePak
         Dim i As Integer
         Dim rf As FileStream
         Dim buffer() As Byte
-        Dim ftp_out_rapide As FileStream
+        Dim ArchiveStream As FileStream
         Dim W As BinaryWriter
         Dim WH As BinaryWriter
         Dim bufferFT() As Byte
 
-        Dim PB As Integer
-        Dim PABF As Integer
-
         'Definition Type
-        ftp_out_rapide = New FileStream(target, FileMode.Create, FileAccess.Write)
-        W = New BinaryWriter(ftp_out_rapide)
+        ArchiveStream = New FileStream(target, FileMode.Create, FileAccess.Write)
+        W = New BinaryWriter(ArchiveStream)
         W.Seek(48, SeekOrigin.Begin) 'On laisse la place pour ecrire l'entête HEADER + Lettre Verif + HASH SHA1"
         totaldata = 48
         ' With no files the arrays are empty, and the archive holds no entry.
         If totalint > 0 Then Pos(0) = 48 'Pour le premier occurence
-        PABF = 0
 
         'Ecriture des datas
         ' A source that fails to open or read closes the archive and itself before the error
@@ -230,91 +225,82 @@ Public Class RePak
             Throw
         End Try
 
-        Dim LauncherFT As System.IO.FileStream
+        Dim TableStream As System.IO.FileStream
         ' Temporary table file in the current directory, deleted at the end.
-        LauncherFT = New FileStream("FT.dat", FileMode.Create, FileAccess.Write) '
-        WH = New BinaryWriter(LauncherFT)
+        TableStream = New FileStream("FT.dat", FileMode.Create, FileAccess.Write) '
+        WH = New BinaryWriter(TableStream)
         WH.Seek(0, SeekOrigin.Begin) 'On commence à ±0 de l'entête HEADER
-        Dim DataModet As Integer
-        Dim ABS As Integer
-        Dim ArmyModet As Integer
+        Dim OriginalSize As Integer
 
         For i3 = 0 To totalint - 1 Step 1
-            DataModet = 0
-            DataModet = Size(i3)
-            ArmyModet = 0
-            ArmyModet = stp(i3)
-            ABS = 0
-            ABS = Pos(i3)
-            PB = 0
-            PB = ZSize(i3)
+            OriginalSize = stp(i3)
             bufferFT = StrToByteArray(Tph(i3))
-            Dim num44 As Byte = 1
-            Dim OldAppParRapportLeDernier0 As Byte = 0
-            Dim SHA1Mensura As New System.Security.Cryptography.SHA1CryptoServiceProvider()
+            Dim Unknown02 As Byte = 1
+            Dim Zero As Byte = 0
+            Dim SHA1Provider As New System.Security.Cryptography.SHA1CryptoServiceProvider()
             ' This is one implementation of the abstract class SHA1.
             Dim FS As System.IO.FileStream = System.IO.File.Open(ft(i3), FileMode.Open, FileAccess.Read, FileShare.Read)
             FS.Position = 0
             ' SHA1 of each uncompressed source file.
-            Dim hash() As Byte = SHA1Mensura.ComputeHash(FS)
+            Dim hash() As Byte = SHA1Provider.ComputeHash(FS)
             FS.Close()
             FS.Dispose()
             ''***************************
             With WH 'On Crée la table
                 ' Each entry is 41 bytes plus the name: compressed size, original size, offset,
                 ' hash, four flag bytes, name length, name, zero.
-                .Write(DataModet) 'ZSize
-                .Write(ArmyModet) 'Size
-                .Write(ABS) 'POS
+                .Write(Size(i3)) 'ZSize
+                .Write(OriginalSize) 'Size
+                .Write(Pos(i3)) 'POS
                 'ECRITURE SHA
                 .Write(hash) '20 OCTETS
-                .Write(OldAppParRapportLeDernier0) '1 octet
-                .Write(num44) '1 octet
-                .Write(OldAppParRapportLeDernier0) '1 octet
-                .Write(OldAppParRapportLeDernier0) '1 octet
-                .Write(PB) '4 octets
+                .Write(Zero) '1 octet
+                .Write(Unknown02) '1 octet
+                .Write(Zero) '1 octet
+                .Write(Zero) '1 octet
+                .Write(NameLength(i3)) '4 octets
                 .Write(bufferFT) 'FileName
-                .Write(OldAppParRapportLeDernier0) '1 octet (Zero)
+                .Write(Zero) '1 octet (Zero)
             End With
             Application.DoEvents()
         Next
 
         WH.Close()
-        LauncherFT.Close()
-        LauncherFT.Dispose()
+        TableStream.Close()
+        TableStream.Dispose()
 
-        Dim DECRYPTED() As Byte 'ref : http://www.vbforums.com/showthread.php?205250-VB-RC4-String-Encryption-Decryption
-        DECRYPTED = My.Computer.FileSystem.ReadAllBytes("FT.dat")
+        Dim Table() As Byte 'ref : http://www.vbforums.com/showthread.php?205250-VB-RC4-String-Encryption-Decryption
+        Table = My.Computer.FileSystem.ReadAllBytes("FT.dat")
 
         Dim Key2() As Byte = {&H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0, &H0}
-        ' Encrypted in place; DECRYPTED now holds the encrypted table.
-        RC4EnDeCrypt(DECRYPTED, Key2)
+        ' Encrypted in place; Table now holds the encrypted table.
+        RC4EnDeCrypt(Table, Key2)
 
-        Dim TotalLauncher As Integer = 0
+        Dim TableOffset As Integer = 0
         ' Closing W flushes the data so FileLen returns the table offset.
         W.Close()
-        TotalLauncher = FileLen(target)
+        TableOffset = FileLen(target)
 
-        ' her e Copy section launcher
-        Dim WH5 As System.IO.FileStream
-        WH5 = New FileStream(target, FileMode.Open, FileAccess.Write)
+        ' Here the table section is appended
+        Dim AppendStream As System.IO.FileStream
+        AppendStream = New FileStream(target, FileMode.Open, FileAccess.Write)
         Dim W2 As BinaryWriter
-        W2 = New BinaryWriter(WH5)
+        W2 = New BinaryWriter(AppendStream)
         W2.Seek(0, SeekOrigin.End)
-        W2.Write(DECRYPTED)
+        W2.Write(Table)
         W2.Close()
 
         ' Focus section header pour écrire !
         'Ref : http://www.snippetscenter.com/FileOperations/Create-SHA1-Checksum-in-VB-net-handgefertigte-SHA1-Prf.html
 
         ' Verbose calculating of SHA1 of FileTable
-        Dim SHA1Mensura2 As New System.Security.Cryptography.SHA1CryptoServiceProvider()
+        Dim SHA1Provider2 As New System.Security.Cryptography.SHA1CryptoServiceProvider()
         ' This is one implementation of the abstract class SHA1.
         Dim FSA As System.IO.FileStream = System.IO.File.Open(target, FileMode.Open)
         ' Hash starts after the 48-byte slot and runs to the end, so it must follow appending the
         ' table.
         FSA.Position = 48
-        Dim hash2() As Byte = SHA1Mensura2.ComputeHash(FSA)
+        Dim hash2() As Byte = SHA1Provider2.ComputeHash(FSA)
         FSA.Close()
         FSA.Dispose()
 
@@ -325,47 +311,35 @@ Public Class RePak
         W2.Seek(0, SeekOrigin.Begin)
 
 
-        Dim binvalue As String
-        binvalue = "MCPK"
-        Dim LL As Byte()
-        LL = StrToByteArray(binvalue)
-
-        Dim Num0 As Integer = 0
-        Num0 = version
-
-        Dim fort As Integer = 0
-        fort = built
-
-        Dim EnBloc As Integer = 0
-        ' Entry count equals the number of files found.
-        EnBloc = totalint
+        Dim Signature As Byte() = StrToByteArray("MCPK")
 
         With W2
 
             '0 a 3 -> MCPK Bin Value
-            .Write(LL) ' 4 Octets
+            .Write(Signature) ' 4 Octets
 
             '4 a 7  -> Version
-            .Write(Num0) ' 4 Octets
+            .Write(version) ' 4 Octets
 
             '8 a 11  -> Build
-            .Write(fort) ' 4 Octets
+            .Write(built) ' 4 Octets
 
             '12 a 31 -> HASH SHA1
             .Write(hash2) '20 Octets
 
             '32 a 35 -> Position de la table
-            .Write(TotalLauncher) ' 4 Octets
+            .Write(TableOffset) ' 4 Octets
 
             '36 a 39 -> FT Comptabilité
-            .Write(EnBloc) '4 Octets
+            ' Entry count equals the number of files found.
+            .Write(totalint) '4 Octets
 
         End With
         W2.Close()
 
         ' CLOSE ALL
-        ftp_out_rapide.Close()
-        ftp_out_rapide.Dispose()
+        ArchiveStream.Close()
+        ArchiveStream.Dispose()
         FileSystem.Kill("FT.dat")
         ' END OF CLOSE
         ''***************************
