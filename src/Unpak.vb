@@ -16,8 +16,6 @@ Public Class Unpak
     <DllImport("zlib1.dll", EntryPoint:="uncompress", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)> Private Shared Function uncompress(ByVal dest As Byte(), ByRef destLen As Integer, ByVal src As Byte(), ByVal srcLen As Integer) As Integer
     End Function
 
-    Private yoyo As String
-
     ' la fonction de cryptage est similaire à la fonction de décryptage
     Shared Function RC4EnDeCrypt(ByVal plaintxt As Byte(), ByVal password As Byte()) As Byte()
         ' La clef est utilisée comme graine. Le cryptogramme est obtenu en
@@ -126,28 +124,28 @@ Public Class Unpak
                 ' 36 - 39 : nombre de fichiers
                 UnPakStream.Seek(32, 0)
                 ' 32 - 35 Position de l'index
-                Dim longueurcompresse(3) As Byte
-                UnPakStream.Read(longueurcompresse, 0, 4)
+                Dim positionindex(3) As Byte
+                UnPakStream.Read(positionindex, 0, 4)
                 ' 36 - 39 Count
                 Dim filescount(3) As Byte
                 UnPakStream.Read(filescount, 0, 4)
 
                 ' Nombre de fichiers
-                Dim longueur As Integer
+                Dim nbfichiers As Integer
                 ' Position de l'index
                 Dim offset As Integer
 
                 ' Décodage du code hexa et migration en décimal
 
-                offset = ArrayToOffset(longueurcompresse)
-                longueur = ArrayToOffset(filescount)
+                offset = ArrayToOffset(positionindex)
+                nbfichiers = ArrayToOffset(filescount)
 
-                Dim inputlonggain As Integer = Taille - offset
+                Dim longueurindex As Integer = Taille - offset
 
-                Dim buffcripted(inputlonggain - 1) As Byte
+                Dim buffcripted(longueurindex - 1) As Byte
                 UnPakStream.Seek(offset, 0)
 
-                UnPakStream.Read(buffcripted, 0, inputlonggain)
+                UnPakStream.Read(buffcripted, 0, longueurindex)
 
                 ' Configuration du mot de passe
                 Dim mypassword(15) As Byte
@@ -179,9 +177,9 @@ Public Class Unpak
                 ' length filename	(4 bytes)
                 ' fix @ (1 byte)
                 Dim longueurFile(3) As Byte
-                Dim CompressedSizeFile(3) As Byte
-                Dim ModifTimeFile(3) As Byte
-                Dim Traveler1(23) As Byte
+                Dim unpaksizeFile(3) As Byte
+                Dim positionFile(3) As Byte
+                Dim hashflags(23) As Byte
                 Dim lengthfilename(3) As Byte
 
                 ' Position pour affichage progresse
@@ -192,37 +190,37 @@ Public Class Unpak
                 ' Longueur fichier (a dézipper)
                 Dim longueurfilezip As Integer
                 ' Nom du fichier
-                Dim lengthfilenamexxx As String
+                Dim nomfichier As String
                 ' Taille du fichier décompressé
                 Dim sizefile As Integer
                 ' Longueur du nom de fichier
-                Dim sizefilezip As Integer
+                Dim longueurnom As Integer
                 ' Position du fichier dans le pak
                 Dim offsetfilez As Integer
 
-                For nombrefichier As Integer = 0 To longueur - 1
+                For nombrefichier As Integer = 0 To nbfichiers - 1
                     Array.Copy(buffcripted, pointeurbuff, longueurFile, 0, 4)
                     pointeurbuff = pointeurbuff + 4
-                    Array.Copy(buffcripted, pointeurbuff, CompressedSizeFile, 0, 4)
+                    Array.Copy(buffcripted, pointeurbuff, unpaksizeFile, 0, 4)
                     pointeurbuff = pointeurbuff + 4
-                    Array.Copy(buffcripted, pointeurbuff, ModifTimeFile, 0, 4)
+                    Array.Copy(buffcripted, pointeurbuff, positionFile, 0, 4)
                     pointeurbuff = pointeurbuff + 4
-                    Array.Copy(buffcripted, pointeurbuff, Traveler1, 0, 24)
+                    Array.Copy(buffcripted, pointeurbuff, hashflags, 0, 24)
                     pointeurbuff = pointeurbuff + 24
                     Array.Copy(buffcripted, pointeurbuff, lengthfilename, 0, 4)
                     pointeurbuff = pointeurbuff + 4
                     longueurfilezip = ArrayToOffset(longueurFile)
-                    sizefile = ArrayToOffset(CompressedSizeFile)
-                    offsetfilez = ArrayToOffset(ModifTimeFile)
-                    sizefilezip = ArrayToOffset(lengthfilename)
+                    sizefile = ArrayToOffset(unpaksizeFile)
+                    offsetfilez = ArrayToOffset(positionFile)
+                    longueurnom = ArrayToOffset(lengthfilename)
 
-                    Dim filenamepack(sizefilezip - 1 - 1) As Byte
-                    Array.Copy(buffcripted, pointeurbuff, filenamepack, 0, sizefilezip - 1)
-                    pointeurbuff = pointeurbuff + sizefilezip - 1
+                    Dim filenamepack(longueurnom - 1 - 1) As Byte
+                    Array.Copy(buffcripted, pointeurbuff, filenamepack, 0, longueurnom - 1)
+                    pointeurbuff = pointeurbuff + longueurnom - 1
 
-                    lengthfilenamexxx = bytesToString(filenamepack)
+                    nomfichier = bytesToString(filenamepack)
 
-                    Array.Copy(buffcripted, pointeurbuff, Traveler1, 0, 1)
+                    Array.Copy(buffcripted, pointeurbuff, hashflags, 0, 1)
 
                     pointeurbuff = pointeurbuff + 1
 
@@ -234,7 +232,7 @@ Public Class Unpak
                     Dim uncompressbytearray As Byte() = New Byte(lengthuncompress) {}
 
                     ' A name that leads out of the target folder is refused here.
-                    Dim entrypath As String = SgbinUnpak.EntryOutputPath(target, lengthfilenamexxx)
+                    Dim entrypath As String = SgbinUnpak.EntryOutputPath(target, nomfichier)
                     If longueurfilezip <> sizefile Then
                         ' Tests des retours d'erreur de l'uncompress
                         Select Case Me.UncompressByteArray(uncompressbytearray, sizefile, fileinput, longueurfilezip)
@@ -274,9 +272,9 @@ Public Class Unpak
 
                     ' Affichage pourcentage progression
 
-                    position = (nombrefichier / longueur) * 100
+                    position = (nombrefichier / nbfichiers) * 100
                     PakUnpak.ProgressBar.Value = position
-                    PakUnpak.Status.Text = "UnPak (" & nombrefichier + 1 & " / " & longueur & ") : " & lengthfilenamexxx
+                    PakUnpak.Status.Text = "UnPak (" & nombrefichier + 1 & " / " & nbfichiers & ") : " & nomfichier
                     Application.DoEvents()
                 Next
 
