@@ -141,12 +141,12 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
             Else
                 fsIn.Seek(32, SeekOrigin.Begin)
 
-                Dim nbrbyte(3) As Byte
-                fsIn.Read(nbrbyte, 0, 4)
+                Dim offsetheaderbytes(3) As Byte
+                fsIn.Read(offsetheaderbytes, 0, 4)
                 Dim nbrentrie(3) As Byte
                 fsIn.Read(nbrentrie, 0, 4)
 
-                Dim offsetheader As Integer = ArrayToOffset(nbrbyte)
+                Dim offsetheader As Integer = ArrayToOffset(offsetheaderbytes)
                 Dim nbrofentrie As Integer = ArrayToOffset(nbrentrie)
 
 
@@ -177,30 +177,30 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
                 RC4EnDeCrypt(header, key)
 
 
-                Dim fileindex(3) As Byte
-                Dim compressedsize(3) As Byte
+                Dim compressedsizebytes(3) As Byte
+                Dim finalsizebytes(3) As Byte
                 Dim fileoffset(3) As Byte
-                Dim filenamebytes(23) As Byte
+                Dim hashflags(23) As Byte
                 Dim namelength(3) As Byte
 
 
-                Dim filenumber As Integer = 0
+                Dim progress As Integer = 0
                 Dim fileoffseth As Integer = 0
 
                 For fnumber = 0 To nbrofentrie - 1
-                    Array.Copy(header, fileoffseth, fileindex, 0, 4) 'On trie le header
+                    Array.Copy(header, fileoffseth, compressedsizebytes, 0, 4) 'On trie le header
                     fileoffseth += 4
-                    Array.Copy(header, fileoffseth, compressedsize, 0, 4)
+                    Array.Copy(header, fileoffseth, finalsizebytes, 0, 4)
                     fileoffseth += 4
                     Array.Copy(header, fileoffseth, fileoffset, 0, 4)
                     fileoffseth += 4
-                    Array.Copy(header, fileoffseth, filenamebytes, 0, 24)
+                    Array.Copy(header, fileoffseth, hashflags, 0, 24)
                     fileoffseth += 24
                     Array.Copy(header, fileoffseth, namelength, 0, 4)
                     fileoffseth += 4
 
-                    Dim index As Integer = ArrayToOffset(fileindex)
-                    Dim finalsize As Integer = ArrayToOffset(compressedsize)
+                    Dim compressedsize As Integer = ArrayToOffset(compressedsizebytes)
+                    Dim finalsize As Integer = ArrayToOffset(finalsizebytes)
                     Dim foffset As Integer = ArrayToOffset(fileoffset)
                     Dim flengh As Integer = ArrayToOffset(namelength)
                     Dim fname(flengh - 1 - 1) As Byte
@@ -208,23 +208,23 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
                     Array.Copy(header, fileoffseth, fname, 0, flengh - 1)
                     fileoffseth += (flengh - 1)
                     Dim FileName As String = bytesToString(fname)
-                    Array.Copy(header, fileoffseth, filenamebytes, 0, 1)
+                    Array.Copy(header, fileoffseth, hashflags, 0, 1)
                     fileoffseth += 1
 
                     fsIn.Seek(foffset, SeekOrigin.Begin)
 
-                    Dim compressedData(0 To index - 1) As Byte
-                    fsIn.Read(compressedData, 0, index)
+                    Dim compressedData(0 To compressedsize - 1) As Byte
+                    fsIn.Read(compressedData, 0, compressedsize)
 
                     Dim uncompresseddatasize As Integer = CInt(finalsize + finalsize * 0.1 + 12)
                     Dim uncompresseddata(uncompresseddatasize) As Byte
 
-                    If index <> finalsize Then
+                    If compressedsize <> finalsize Then
 
                         Dim ret As Integer
 
 
-                        ret = UncompressByteArray(uncompresseddata, finalsize, compressedData, index)
+                        ret = UncompressByteArray(uncompresseddata, finalsize, compressedData, compressedsize)
 
 
                         Select Case ret
@@ -274,8 +274,8 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
 
                     End If
 
-                    filenumber = CInt(fnumber / nbrofentrie * 100)
-                    FormSgbinUnpak.ProgressBar.Value = filenumber
+                    progress = CInt(fnumber / nbrofentrie * 100)
+                    FormSgbinUnpak.ProgressBar.Value = progress
                     FormSgbinUnpak.Status.Text = "UnPak (" & fnumber + 1 & " / " & nbrofentrie & ") : " & FileName
                     Application.DoEvents()
                 Next
@@ -301,7 +301,6 @@ ByVal dest As Byte, ByVal destLen As IntPtr, ByVal src As IntPtr, ByVal srcLen A
 
                 Next
 
-CloseSource:
                 fsIn.Close()
                 fsIn.Dispose()
 
