@@ -14,7 +14,6 @@ Imports System.Runtime.InteropServices
 
 Public Class VilleImport
 
-    Private yoyo As String
     ' ZLib constants.
     Private Const Z_OK As Integer = 0
 
@@ -211,21 +210,20 @@ Public Function UnPak(ByVal source As String, ByVal target As String, ByVal City
 
             'Définition des variables
             Dim x As Integer
-            Dim ByteOfset1bis(3) As Byte
-            Dim ByteOfset3bis(3) As Byte
-            Dim ByteOfset4bis(3) As Byte
-            Dim ByteOfset2bis(23) As Byte
-            Dim ByteOfset4Test(3) As Byte
+            Dim CompressedSizeBytes(3) As Byte
+            Dim OriginalSizeBytes(3) As Byte
+            Dim PositionBytes(3) As Byte
+            Dim HashFlags(23) As Byte
+            Dim FileNameLengthBytes(3) As Byte
             Dim ByteCount As Integer
             Dim FileIndex As Integer
-            Dim PosOfset1 As Integer
-            Dim PosOfset3 As Integer
-            Dim PosOfset4 As Integer
+            Dim CompressedSize As Integer
+            Dim OriginalSize As Integer
+            Dim FilePosition As Integer
             Dim FileNameLenght As Integer
             Dim FileNameArray() As Byte
-            Dim PREBUFFER() As Byte
             Dim LongueurBuffer As Integer
-            Dim FileCompressArray() As Byte
+            Dim UncompressedArray() As Byte
             Dim outFileCities As FileStream
             Dim writer As BinaryWriter
             x = 0
@@ -233,47 +231,46 @@ Public Function UnPak(ByVal source As String, ByVal target As String, ByVal City
             For FileIndex = 0 To (FileCount - 1)
 
 
-                Array.Copy(Entete, ByteCount, ByteOfset1bis, 0, 4)
+                Array.Copy(Entete, ByteCount, CompressedSizeBytes, 0, 4)
                 ByteCount = ByteCount + 4
-                Array.Copy(Entete, ByteCount, ByteOfset3bis, 0, 4)
+                Array.Copy(Entete, ByteCount, OriginalSizeBytes, 0, 4)
                 ByteCount = ByteCount + 4
-                Array.Copy(Entete, ByteCount, ByteOfset4bis, 0, 4)
+                Array.Copy(Entete, ByteCount, PositionBytes, 0, 4)
                 ByteCount = ByteCount + 4
-                Array.Copy(Entete, ByteCount, ByteOfset2bis, 0, 24)
+                Array.Copy(Entete, ByteCount, HashFlags, 0, 24)
                 ByteCount = ByteCount + 24
-                Array.Copy(Entete, ByteCount, ByteOfset4Test, 0, 4)
+                Array.Copy(Entete, ByteCount, FileNameLengthBytes, 0, 4)
                 ByteCount = ByteCount + 4
 
-                PosOfset1 = ArrayToOffset(ByteOfset1bis)
-                PosOfset3 = ArrayToOffset(ByteOfset3bis)
-                PosOfset4 = ArrayToOffset(ByteOfset4bis)
-                FileNameLenght = ArrayToOffset(ByteOfset4Test)
+                CompressedSize = ArrayToOffset(CompressedSizeBytes)
+                OriginalSize = ArrayToOffset(OriginalSizeBytes)
+                FilePosition = ArrayToOffset(PositionBytes)
+                FileNameLenght = ArrayToOffset(FileNameLengthBytes)
 
                 ReDim FileNameArray(0 To CInt(FileNameLenght - 1 - 1))
                 Array.Copy(Entete, ByteCount, FileNameArray, 0, FileNameLenght - 1)
                 ByteCount = ByteCount + FileNameLenght - 1
                 FileName = bytesToString(FileNameArray)
 
-                Array.Copy(Entete, ByteCount, ByteOfset2bis, 0, 1)
+                Array.Copy(Entete, ByteCount, HashFlags, 0, 1)
                 ByteCount = ByteCount + 1
 
-                s.Seek(PosOfset4, SeekOrigin.Begin)
+                s.Seek(FilePosition, SeekOrigin.Begin)
 
-                If PosOfset1 < 0 OrElse PosOfset3 < 0 Then
+                If CompressedSize < 0 OrElse OriginalSize < 0 Then
                     MsgBox("Input file corrupted", MsgBoxStyle.Exclamation, "Compression Error")
                     GoTo outcitiesxl
                 End If
 
-                ReDim BinaireCompresse(0 To PosOfset1 - 1)
-                s.Read(BinaireCompresse, 0, PosOfset1)
+                ReDim BinaireCompresse(0 To CompressedSize - 1)
+                s.Read(BinaireCompresse, 0, CompressedSize)
 
-                PREBUFFER = Nothing
                 'BUFFER ne doit pas être trop juste ou trop long
-                LongueurBuffer = CType((PosOfset3 + (PosOfset3 * 0.1) + 12), Integer)
-                ReDim FileCompressArray(0 To LongueurBuffer)
+                LongueurBuffer = CType((OriginalSize + (OriginalSize * 0.1) + 12), Integer)
+                ReDim UncompressedArray(0 To LongueurBuffer)
 
-                If PosOfset1 <> PosOfset3 Then
-                    Select Case UncompressByteArray(FileCompressArray, PosOfset3, BinaireCompresse, PosOfset1)
+                If CompressedSize <> OriginalSize Then
+                    Select Case UncompressByteArray(UncompressedArray, OriginalSize, BinaireCompresse, CompressedSize)
                         Case Z_MEM_ERROR ' Insufficient memory
                             MsgBox("Insufficient memory", MsgBoxStyle.Exclamation, "Compression Error")
                             GoTo outcitiesxl
@@ -285,11 +282,11 @@ Public Function UnPak(ByVal source As String, ByVal target As String, ByVal City
                             GoTo outcitiesxl
 
                         Case Else
-                            ReDim Preserve FileCompressArray(0 To PosOfset3 - 1)
+                            ReDim Preserve UncompressedArray(0 To OriginalSize - 1)
                             outFileCities = New FileStream(target & "\" & Solofilename, FileMode.Create, FileAccess.Write)
                             writer = New BinaryWriter(outFileCities)
                             With writer
-                                .Write(FileCompressArray)
+                                .Write(UncompressedArray)
                                 writer.Close()
                             End With
                             outFileCities.Close()
@@ -333,17 +330,13 @@ Public Function UnPak(ByVal source As String, ByVal target As String, ByVal City
                 Stringstream.Seek(0, SeekOrigin.End)
                 Dim sr As StreamWriter
                 sr = New StreamWriter(Stringstream)
-                Dim myXMLTextWriter2 As Xml.XmlTextWriter
-                myXMLTextWriter2 = New Xml.XmlTextWriter(sr)
 
                 sr.Write(ControlChars.NewLine & "</luatable>" & ControlChars.NewLine)
 
                 sr.Flush()
                 sr.Close()
-                myXMLTextWriter2 = Nothing
                 sr = Nothing
                 Stringstream = Nothing
-fin:
                 s.Close()
                 s.Dispose()
 
