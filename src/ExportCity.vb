@@ -126,22 +126,21 @@ Public Class ExportCity
         Dim streamread As FileStream
         Dim FileBin() As Byte
         Dim FileList As ArrayList
-        Dim FilePosBin As Integer
+        Dim FileCount As Integer
         Dim FileExportList As ArrayList
         Dim streamMap As FileStream
         Dim bwMap, TOCBW, bw As BinaryWriter
         Dim bwft As BinaryWriter
         Dim StampBin() As Byte
-        Dim FlightTableBin() As Byte
+        Dim FileTableBin() As Byte
         Dim FileName() As Byte
-        Dim POSTOCBIN As Integer
         Dim streamtoc, streammaps, streamft As FileStream
-        Dim shalist() As String
+        Dim namelist() As String
         Dim listelen() As Integer
         Dim pathlen As Integer
         Dim shaMap, shaMaps As SHA1CryptoServiceProvider
         Dim currentSourceFileIn As FileStream
-        Dim filestamp, posstamp As Integer
+        Dim posstamp As Integer
         Dim tmpList As ArrayList
         Dim streamread2 As FileStream
         Dim tempFileName, AppPath As String
@@ -199,31 +198,29 @@ Public Class ExportCity
 
         FileList = New ArrayList
         FileExportList = New ArrayList
-        shalist = Nothing
+        namelist = Nothing
         listelen = Nothing
 
-        FilePosBin = 1
+        FileCount = 1
 
         FileList.Add(source)
         FileExportList.Add(FileLen(source))
 
-        ReDim shalist(FileList.Count - 1)
+        ReDim namelist(FileList.Count - 1)
         ReDim listelen(FileList.Count - 1)
         ReDim StartFilePos(FileList.Count - 1)
         ReDim FileTotalLen(FileList.Count - 1)
 
-        shalist(0) = System.IO.Path.PathSeparator
+        namelist(0) = System.IO.Path.PathSeparator
         pathlen = InStrRev(FileList(0), "\")
-        shalist(0) = Right(FileList(0), Len(FileList(0)) - pathlen)
-        listelen(0) = Len(shalist(0)) + 1
+        namelist(0) = Right(FileList(0), Len(FileList(0)) - pathlen)
+        listelen(0) = Len(namelist(0)) + 1
 
         streamtoc = New FileStream(target, FileMode.Create, FileAccess.Write)
         TOCBW = New BinaryWriter(streamtoc)
         TOCBW.Seek(48, SeekOrigin.Begin)
-        POSTOCBIN = CInt(48)
 
-        StartFilePos(0) = CInt(48)
-        filestamp = 0
+        StartFilePos(0) = 48
 
         streamread = New FileStream(CStr(FileList(0)), FileMode.Open, FileAccess.Read)
         ReDim FileBin(FileExportList(0) - 1)
@@ -246,7 +243,7 @@ Public Class ExportCity
 
 
         '--------------------------------------------------
-        'Flight table
+        'File table
         '--------------------------------------------------
         My.Forms.PakUnpak.Status.Text = "RePak "
         System.Windows.Forms.Application.DoEvents()
@@ -255,22 +252,12 @@ Public Class ExportCity
         bwft = New BinaryWriter(streamft)
         bwft.Seek(0, SeekOrigin.Begin)
 
-        Dim value1 As Integer = 0
-        value1 = FileTotalLen(0)        'compressed length - offset 0
+        Dim OriginalLength As Integer = FileExportList(0)
 
-        Dim value2 As Integer = 0
-        value2 = FileExportList(0)      'uncompressed length  - offset 4
+        FileName = StrToByteArray(namelist(0))
 
-        Dim value3 As Integer = 0
-        value3 = StartFilePos(0)        'offset into pak file - offset 8
-
-        Dim value4 As Integer = 0
-        value4 = listelen(0)            'filename length - offset 36
-
-        FileName = StrToByteArray(shalist(0))
-
-        Dim value10 As Byte = 0
-        Dim value11 As Byte = 1
+        Dim Zero As Byte = 0
+        Dim Unknown02 As Byte = 1
 
         shaMap = New SHA1CryptoServiceProvider()
         currentSourceFileIn = System.IO.File.Open(FileList(0), FileMode.Open, FileAccess.Read, FileShare.Read)
@@ -283,18 +270,18 @@ Public Class ExportCity
 
         With bwft
 
-            .Write(value1)
-            .Write(value2)
-            .Write(value3)
+            .Write(FileTotalLen(0))        'compressed length - offset 0
+            .Write(OriginalLength)      'uncompressed length  - offset 4
+            .Write(StartFilePos(0))        'offset into pak file - offset 8
             .Write(StampBin)
-            .Write(value10)
-            .Write(value11)
-            .Write(value10)
-            .Write(value10)
-            .Write(value4)
+            .Write(Zero)
+            .Write(Unknown02)
+            .Write(Zero)
+            .Write(Zero)
+            .Write(listelen(0))            'filename length - offset 36
             .Write(FileName)
 
-            .Write(value10)
+            .Write(Zero)
 
         End With
 
@@ -306,34 +293,33 @@ Public Class ExportCity
 
 
         '--------------------------------------------------
-        'Encrypt flight table file section
+        'Encrypt file table section
         '--------------------------------------------------
 
-        FlightTableBin = My.Computer.FileSystem.ReadAllBytes("FT.dat")
+        FileTableBin = My.Computer.FileSystem.ReadAllBytes("FT.dat")
 
         ' RC4 key of the pak format: put the 16 key bytes here
-        Dim command2(15) As Byte
-        command2(0) = &H0
-        command2(1) = &H0
-        command2(2) = &H0
-        command2(3) = &H0
-        command2(4) = &H0
-        command2(5) = &H0
-        command2(6) = &H0
-        command2(7) = &H0
-        command2(8) = &H0
-        command2(9) = &H0
-        command2(10) = &H0
-        command2(11) = &H0
-        command2(12) = &H0
-        command2(13) = &H0
-        command2(14) = &H0
-        command2(15) = &H0
+        Dim RC4Key(15) As Byte
+        RC4Key(0) = &H0
+        RC4Key(1) = &H0
+        RC4Key(2) = &H0
+        RC4Key(3) = &H0
+        RC4Key(4) = &H0
+        RC4Key(5) = &H0
+        RC4Key(6) = &H0
+        RC4Key(7) = &H0
+        RC4Key(8) = &H0
+        RC4Key(9) = &H0
+        RC4Key(10) = &H0
+        RC4Key(11) = &H0
+        RC4Key(12) = &H0
+        RC4Key(13) = &H0
+        RC4Key(14) = &H0
+        RC4Key(15) = &H0
 
 
-        RC4EnDeCrypt(FlightTableBin, command2)
+        RC4EnDeCrypt(FileTableBin, RC4Key)
 
-        posstamp = 0
 
         TOCBW.Close()
 
@@ -346,7 +332,7 @@ Public Class ExportCity
 
         With bwMap
 
-            .Write(FlightTableBin)
+            .Write(FileTableBin)
 
         End With
 
@@ -367,26 +353,14 @@ Public Class ExportCity
         Dim value As String = "MCPK"
         FileName = StrToByteArray(value)
 
-        Dim value5 As Integer = 0
-        value5 = version
-
-        Dim value6 As Integer = 0
-        value6 = built
-
-        Dim value7 As Integer = 0
-        value7 = FilePosBin
-
-
-
-
         With bw
 
             .Write(FileName)
-            .Write(value5)
-            .Write(value6)
+            .Write(version)
+            .Write(built)
             .Write(StampBin)
             .Write(posstamp)
-            .Write(value7)
+            .Write(FileCount)
 
         End With
 
