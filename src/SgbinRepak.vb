@@ -100,7 +100,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
     End Function
 #End Region
 
-#Region "test"
+#Region "encoding"
     ''' <summary>
     ''' ISO-8859-1 maps each byte to one character and back, so binary files round-trip. It must
     ''' match ByteArrayToString.
@@ -134,7 +134,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
         Dim FullName As New ArrayList
         Dim NameTabs As String()
         Dim Filetab As Integer
-        Dim NameTabs_Position As Integer()
+        Dim NameTabs_Length As Integer()
         Dim ddsFileTab As New ArrayList
         Dim compressedlength As Integer()
         Dim originallength As New ArrayList
@@ -144,7 +144,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
         Dim SHAProvider As SHA1CryptoServiceProvider
         Dim SHAHash As Byte()
         Dim PositionData As Integer
-        Dim i As FileStream
+        Dim SourceStream As FileStream
         Dim SHAProvider2 As SHA1CryptoServiceProvider
         Dim SHAHash2 As Byte()
         Dim msjdds As String
@@ -463,8 +463,6 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 ' The wrapped array is the DDS length plus 16 bytes, with the DDS copied from
                 ' offset 10 and six closing bytes after it. A 1000-byte DDS gives 1016 bytes.
                 ReDim ddsFileArrayCc(ddsFileArray.Length - 1 + 10 + 6)
-                Dim ddsMyCiDdsSize2 As Integer = 0
-                ddsMyCiDdsSize2 = (ddsFileArray.Length)
                 ddsFileArrayCc(0) = 1
                 ddsFileArrayCc(1) = 0
                 ddsFileArrayCc(2) = 0
@@ -499,7 +497,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                     ' The DDS length is written into bytes 6 to 9 as a little-endian Int32, over
                     ' the zeros set above. For example, 1000 becomes E8 03 00 00.
                     .Seek(6, SeekOrigin.Begin)
-                    .Write(ddsMyCiDdsSize2)
+                    .Write(ddsFileArray.Length)
 
                 End With
 
@@ -537,7 +535,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
             Next
 
             ReDim NameTabs(FullName.Count - 1)
-            ReDim NameTabs_Position(FullName.Count - 1)
+            ReDim NameTabs_Length(FullName.Count - 1)
             ReDim compressedlength(FullName.Count - 1)
             ReDim originalposition(FullName.Count - 1)
 
@@ -551,7 +549,7 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 NameTabs(Filetab) = Right(FullName(Filetab), Len(FullName(Filetab)) - LastSeparator - 1)
                 ' The +1 counts the zero byte written after the name. It matches the byte count
                 ' because ISO-8859-1 is a single-byte encoding.
-                NameTabs_Position(Filetab) = Len(NameTabs(Filetab)) + 1
+                NameTabs_Length(Filetab) = Len(NameTabs(Filetab)) + 1
                 ' Filetab stays below FTDatSize, so the value runs from 0 to 99.
                 ProgressBarStatus = CInt(Filetab / FTDatSize * 100)
                 FormSgbinRepak.ProgressBar.Value = ProgressBarStatus
@@ -574,10 +572,10 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
 
             For IndexFile = 0 To FTDatSize - 1
 
-                i = New FileStream(FullName.Item(IndexFile), FileMode.Open, FileAccess.Read)
+                SourceStream = New FileStream(FullName.Item(IndexFile), FileMode.Open, FileAccess.Read)
                 Dim DataArray(originallength.Item(IndexFile) - 1) As Byte
-                i.Seek(0, SeekOrigin.Begin)
-                i.Read(DataArray, 0, originallength.Item(IndexFile))
+                SourceStream.Seek(0, SeekOrigin.Begin)
+                SourceStream.Read(DataArray, 0, originallength.Item(IndexFile))
                 ' CompressBytes is called without a temp buffer, so DataArray is replaced by the
                 ' compressed bytes and its new length is read next.
                 CompressBytes(DataArray)
@@ -592,8 +590,8 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                     ' 200, the offsets are 48, 148 and 348.
                     originalposition(IndexFile + 1) = PositionData
                 End If
-                i.Close()
-                i.Dispose()
+                SourceStream.Close()
+                SourceStream.Dispose()
 
                 ProgressBarStatus2 = CInt(IndexFile / FTDatSize * 100)
                 FormSgbinRepak.ProgressBar.Value = ProgressBarStatus2
@@ -608,21 +606,10 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
             BinaryStreamFTwrite.Seek(0, SeekOrigin.Begin)
 
             For index = 0 To FTDatSize - 1
-                Dim CompressedLengthInt As Integer = 0
-                CompressedLengthInt = compressedlength(index)
-
-                Dim OriginalLengthInt As Integer = 0
-                OriginalLengthInt = originallength.Item(index)
-
-                Dim OriginalPositionInt As Integer = 0
-                OriginalPositionInt = originalposition(index)
-
-                Dim NameTabs_PositionInt As Integer = 0
-                NameTabs_PositionInt = NameTabs_Position(index)
-
+                Dim OriginalLengthInt As Integer = originallength.Item(index)
 
                 Dim NameTabsArray As Byte() = StrToByteArray(NameTabs(index))
-                Dim Filetabi As Byte = 0
+                Dim Zero As Byte = 0
                 Dim unknown02 As Byte = 1
 
                 'recupere le SHA1 de chacun des fichiers
@@ -640,18 +627,18 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
 
                     ' Each table entry is 4+4+4+20+1+1+1+1+4 bytes, then the name and a zero byte.
                     ' That is 41 bytes plus the name, so "a.bin" gives 46.
-                    .Write(CompressedLengthInt)
+                    .Write(compressedlength(index))
                     .Write(OriginalLengthInt)
-                    .Write(OriginalPositionInt)
+                    .Write(originalposition(index))
                     .Write(SHAHash)
-                    .Write(Filetabi)
+                    .Write(Zero)
                     .Write(unknown02)
-                    .Write(Filetabi)
-                    .Write(Filetabi)
-                    .Write(NameTabs_PositionInt)
+                    .Write(Zero)
+                    .Write(Zero)
+                    .Write(NameTabs_Length(index))
                     .Write(NameTabsArray)
                     ' The zero byte ends the name.
-                    .Write(Filetabi)
+                    .Write(Zero)
                 End With
                 Application.DoEvents()
 
@@ -707,12 +694,6 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
             Dim strmcp As String = "MCPK"
             Dim cp As Byte() = StrToByteArray(strmcp)
 
-            Dim VersionGame As Integer = 0
-            VersionGame = version
-            Dim BuiltGame As Integer = 0
-            BuiltGame = built
-            Dim NumFilesGame As Integer = 0
-            NumFilesGame = FTDatSize
 
             With BinaryStreamDat2
 
@@ -721,11 +702,11 @@ ByVal sReturnedString As String, ByVal lSize As Integer, ByVal sFileName As Stri
                 ' file count. Each Int32 is written little-endian, at offsets 0, 4, 8, 12, 32 and
                 ' 36.
                 .Write(cp)
-                .Write(VersionGame)
-                .Write(BuiltGame)
+                .Write(version)
+                .Write(built)
                 .Write(SHAHash2)
                 .Write(DatLength)
-                .Write(NumFilesGame)
+                .Write(FTDatSize)
 
             End With
             BinaryStreamDat2.Close()
