@@ -145,9 +145,7 @@ Public Class CXLdataExplorer
                 ' The array length equals the file length, so a single Read fills it.
                 Dim bytesrec(0 To FileLen(nomfichier) - 1) As Byte
                 strread.Read(bytesrec, 0, FileLen(nomfichier))
-                Dim convert As String
-                convert = bytesToString(bytesrec)
-                RichTextBox1.Text = convert
+                RichTextBox1.Text = bytesToString(bytesrec)
                 strread.Close()
                 strread.Dispose()
             Else
@@ -245,19 +243,18 @@ Public Class CXLdataExplorer
     End Sub
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
-        Dim UnpackPath1 As New SgbinUnpak
-        Dim secretfile As String = ""
+        Dim Sgbin As New SgbinUnpak
+        Dim sgbinfile As String = ""
         Dim Repertoire As String = ""
-        secretfile = TreeView1.SelectedNode.FullPath & "\" & ListView1.FocusedItem.Text
+        sgbinfile = TreeView1.SelectedNode.FullPath & "\" & ListView1.FocusedItem.Text
         If FolderBrowserDialog2.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         If Not FolderBrowserDialog2.SelectedPath Is Nothing Then
             Repertoire = FolderBrowserDialog2.SelectedPath
         End If
-        UnpackPath1.SGBINunPak(secretfile, Repertoire)
+        Sgbin.SGBINunPak(sgbinfile, Repertoire)
     End Sub
 
     Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
-        Dim texte As String = ""
         ' The clipboard is cleared even when nothing is selected, so an empty selection leaves it
         ' empty.
         Clipboard.Clear()

@@ -159,19 +159,18 @@ ByVal sFileName As String _
             Exit Sub
         End If
 
-        Dim langItems As New System.Windows.Forms.ListView.SelectedIndexCollection(ListView1)
-        Dim items As New System.Windows.Forms.ListView.ListViewItemCollection(ListView1)
+        Dim SelectedItems As New System.Windows.Forms.ListView.SelectedIndexCollection(ListView1)
 
         ' With no row selected, nothing is imported and no message is shown, but the fields are
         ' still cleared.
-        If langItems.Count <> 0 Then
+        If SelectedItems.Count <> 0 Then
             ' Text(7) and Text(14) read single characters of the row label, so "Region 1 Slot 6"
             ' gives rep "1" and fic "6". This only works while the labels below keep exactly that
             ' layout.
             rep = ListView1.SelectedItems(0).Text(7)
             fic = ListView1.SelectedItems(0).Text(14)
-            Dim form1 As New VilleImport
-            form1.UnPak(fichier, repertoire, TextBox3.Text, rep, fic)
+            Dim import As New VilleImport
+            import.UnPak(fichier, repertoire, TextBox3.Text, rep, fic)
             Application.DoEvents()
         End If
         Button3.Enabled = False
@@ -202,7 +201,7 @@ ByVal sFileName As String _
             Try
 
                 Dim cityname As New ArrayList
-                Dim cities2 As New ArrayList
+                Dim cityfiles As New ArrayList
 
                 'récupération de la liste des regions
                 Dim objReader As New System.IO.StreamReader(SaveGameFolder & "\" & "cities.cxl")
@@ -224,17 +223,15 @@ ByVal sFileName As String _
                         If File.Exists(SaveGameFolder & "\" & sLineRegion) = False Then
                             sLineRegion = "XnoneX"
                         End If
-                        cities2.Add(sLineRegion)
+                        cityfiles.Add(sLineRegion)
                     End If
 
                 Loop
                 objReader.Close()
 
           
-                Dim cityexists As Object
                 For Each cities In citiesxmlfile.getElementsByTagName("luaitem[@key='CityName']")
-                    cityexists = cities.getAttribute("value")
-                    cityname.Add(cityexists)
+                    cityname.Add(cities.getAttribute("value"))
                 Next
                 Dim region As New ArrayList
                 Dim tabsubregion As New ArrayList
@@ -258,7 +255,7 @@ ByVal sFileName As String _
 
 
                 Dim cpt As Integer = 0
-                For Each item In cities2
+                For Each item In cityfiles
                     If item <> "XnoneX" Then
                         ' Chars(14) and Chars(18) of that file name are taken as the region digit
                         ' and slot digit.

@@ -157,9 +157,7 @@ Public Class Cityexport
             fichier.Close()
             ' City names are collected in document order, the same order as the file names above.
             For Each item In oXMLDoc.getElementsByTagName("luaitem[@key='CityName']")
-                Dim test As Object
-                test = (item.getAttribute("value"))
-                ArrayofCities.Add((test))
+                ArrayofCities.Add(item.getAttribute("value"))
             Next
             ' Rows pair names and files by index, so both lists must have the same count and
             ' order.
@@ -185,7 +183,6 @@ Public Class Cityexport
             ModsExport = False
         End If
         Dim SelectedItems As New System.Windows.Forms.ListView.SelectedIndexCollection(ListView1)
-        Dim ListViewItemCollection As New System.Windows.Forms.ListView.ListViewItemCollection(ListView1)
         If SelectedItems.Count = 0 Then
             ' Ne fait rien
         Else

@@ -109,7 +109,7 @@ Public Class FormSgbinRepak
     ''' Runs charger before any click, so Version and Built are read before ButtonCompress can use
     ''' them.
     ''' </summary>
-    Private Sub FormSgbinUnpak_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormSgbinRepak_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         charger()
     End Sub
 

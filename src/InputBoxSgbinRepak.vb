@@ -3,7 +3,6 @@
 ''' </summary>
 Public Class InputBoxSgbinRepak
     Private TextValue As Integer = FormSgbinRepak.NewNameMaxLength
-    Private nonNumberEntered As Boolean = False
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         DialogResult = Windows.Forms.DialogResult.OK
         FormSgbinRepak.NewNameByUser = TextBox1.Text
