@@ -226,9 +226,8 @@ Public Class CXLdataExplorer
             'Editeur Images
             If extension = ".jpg" Or extension = ".png" Or extension = ".tga" Or extension = ".dds" Or extension = ".bmp" Or extension = ".psd" Then
                 ' The file path is quoted so paths with spaces reach the editor as one argument.
-                ' Style 1 is the same as vbNormalFocus.
                 Dim command As String = ImageEditor & " """ & nomfichier & """"
-                Shell(command, 1)
+                Shell(command, vbNormalFocus)
             End If
 
             'Editeur de Texte

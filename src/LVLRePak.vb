@@ -32,7 +32,7 @@ Public Class LVLRePak
             sbox(i) = sbox(j)
             sbox(j) = t
             cypher = sbox((sbox(i) + sbox(j)) Mod 256)
-            plaintxt(n) = CType(plaintxt(n) Xor Convert.ToByte(cypher), Byte)
+            plaintxt(n) = plaintxt(n) Xor Convert.ToByte(cypher)
         Next
         Return plaintxt
     End Function

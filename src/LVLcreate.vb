@@ -36,8 +36,8 @@ Public Class LVLcreate
         Button3.Enabled = False
 
         If SRCfile = "" Or DESTfile = "" Then
-            If langue = "French" Then MsgBox("Fichier source et Fichier de sortie ne peuvent êtres vides.", 0 + 0, "Attention !")
-            If langue = "English" Then MsgBox("Source file and Output file can't be empty.", 0 + 0, "Warning !")
+            If langue = "French" Then MsgBox("Fichier source et Fichier de sortie ne peuvent êtres vides.", MsgBoxStyle.OkOnly, "Attention !")
+            If langue = "English" Then MsgBox("Source file and Output file can't be empty.", MsgBoxStyle.OkOnly, "Warning !")
             Button1.Enabled = True
             Button2.Enabled = True
             Button3.Enabled = True

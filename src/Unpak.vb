@@ -122,7 +122,7 @@ Public Class Unpak
             Else
                 ' 32 - 35 : position de l'index des fichiers
                 ' 36 - 39 : nombre de fichiers
-                UnPakStream.Seek(32, 0)
+                UnPakStream.Seek(32, SeekOrigin.Begin)
                 ' 32 - 35 Position de l'index
                 Dim positionindex(3) As Byte
                 UnPakStream.Read(positionindex, 0, 4)
@@ -143,7 +143,7 @@ Public Class Unpak
                 Dim longueurindex As Integer = Taille - offset
 
                 Dim buffcripted(longueurindex - 1) As Byte
-                UnPakStream.Seek(offset, 0)
+                UnPakStream.Seek(offset, SeekOrigin.Begin)
 
                 UnPakStream.Read(buffcripted, 0, longueurindex)
 
@@ -224,7 +224,7 @@ Public Class Unpak
 
                     pointeurbuff = pointeurbuff + 1
 
-                    UnPakStream.Seek(offsetfilez, 0)
+                    UnPakStream.Seek(offsetfilez, SeekOrigin.Begin)
                     Dim fileinput(longueurfilezip - 1) As Byte
                     UnPakStream.Read(fileinput, 0, longueurfilezip)
                     Dim uncompress As Byte() = Nothing
