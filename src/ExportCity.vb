@@ -271,7 +271,7 @@ Public Class ExportCity
         With bwft
 
             .Write(FileTotalLen(0))        'compressed length - offset 0
-            .Write(OriginalLength)      'uncompressed length  - offset 4
+            .Write(OriginalLength)         'uncompressed length  - offset 4
             .Write(StartFilePos(0))        'offset into pak file - offset 8
             .Write(StampBin)
             .Write(Zero)
